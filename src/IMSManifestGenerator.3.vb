@@ -1,0 +1,4 @@
+Partial Public Class IMSManifestGenerator
+    Inherits System.Windows.Forms.Form
+
+End Class

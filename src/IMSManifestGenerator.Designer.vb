@@ -1,0 +1,4 @@
+Partial Class IMSManifestGenerator
+    Inherits System.Windows.Forms.Form
+
+End Class

@@ -1,0 +1,9 @@
+Option Strict On
+Option Explicit On
+
+Partial Public Class IMSManifestGenerator
+    Inherits System.Windows.Forms.Form
+
+    'Control variables.
+
+End Class
