@@ -712,95 +712,8 @@ Partial Public Class KnowledgeCentreDatabaseAPI
                                                                 ' empty string means "build one from the title".
                                                                 If ReceivedCustomSCOIDString IsNot Nothing Then
 
-                                                                    'If no custom module ID was given then build one from the title
-                                                                    If ReceivedCustomSCOIDString = "" Then
-                                                                        ' A title-based ID is the title with the listed
-                                                                        ' punctuation and all spaces removed. For example,
-                                                                        ' "Fire Safety (Part 2)" becomes "FireSafetyPart2".
-                                                                        ' Only this path strips characters; a custom ID
-                                                                        ' given by the caller is checked as it stands.
-                                                                        ReceivedCustomSCOIDString = ReceivedSCOTitle
-                                                                        ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, "`", "")
-                                                                        ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, "¬", "")
-                                                                        ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, "!", "")
-                                                                        ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, """", "")
-                                                                        ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, "£", "")
-                                                                        ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, "$", "")
-                                                                        ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, "%", "")
-                                                                        ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, "^", "")
-                                                                        ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, "&", "")
-                                                                        ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, "*", "")
-                                                                        ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, "(", "")
-                                                                        ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, ")", "")
-                                                                        ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, "-", "")
-                                                                        ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, "=", "")
-                                                                        ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, "_", "")
-                                                                        ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, "+", "")
-                                                                        ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, "[", "")
-                                                                        ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, "]", "")
-                                                                        ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, "{", "")
-                                                                        ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, "}", "")
-                                                                        ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, ";", "")
-                                                                        ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, ":", "")
-                                                                        ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, "'", "")
-                                                                        ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, "@", "")
-                                                                        ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, "#", "")
-                                                                        ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, "~", "")
-                                                                        ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, ",", "")
-                                                                        ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, "<", "")
-                                                                        ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, ".", "")
-                                                                        ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, ">", "")
-                                                                        ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, "/", "")
-                                                                        ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, "?", "")
-                                                                        ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, "\", "")
-                                                                        ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, "|", "")
-                                                                        ' Characters not in this list, such as tabs or
-                                                                        ' accented letters, stay in the ID. The character
-                                                                        ' checks below then decide whether the whole ID is
-                                                                        ' accepted.
-                                                                        ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, " ", "")
-                                                                        'If nothing is left of the title then use the current ticks instead
-                                                                        If ReceivedCustomSCOIDString = "" Then
-                                                                            ' If the title was nothing but stripped characters,
-                                                                            ' the ID falls back to the tick count of the current
-                                                                            ' time. That is a string of digits of at most 19
-                                                                            ' characters, so it always fits the 30-character
-                                                                            ' limit, and two calls made at different moments get
-                                                                            ' different IDs.
-                                                                            ReceivedCustomSCOIDString = Now.Ticks.ToString
-                                                                        End If
-                                                                    End If
-
-                                                                    ' Starts as valid and is only ever switched to False
-                                                                    ' by a failing character.
-                                                                    Dim ModuleIDIsValid As Boolean = True
-
-                                                                    'The module ID can be no longer than 30 characters
-                                                                    If ReceivedCustomSCOIDString.Length > 30 Then
-                                                                        ' Truncation happens before the character check, so
-                                                                        ' characters beyond position 30 are never examined.
-                                                                        ' Two titles that share their first 30 stripped
-                                                                        ' characters give the same module ID.
-                                                                        ReceivedCustomSCOIDString = ReceivedCustomSCOIDString.Substring(0, 30)
-                                                                    End If
-
-                                                                    'Check that every character of the module ID is alphanumeric
-                                                                    Dim CharacterIndex As Integer
-                                                                    If ReceivedCustomSCOIDString.Length <= 30 Then
-                                                                        CharacterIndex = 0
-                                                                        For CharacterIndex = 0 To ReceivedCustomSCOIDString.Length - 1
-                                                                            ' One character that is neither alphabetic nor
-                                                                            ' numeric rejects the whole ID, and the function
-                                                                            ' then returns "". A custom ID such as "My_Module"
-                                                                            ' is rejected this way, because custom IDs are not
-                                                                            ' stripped.
-                                                                            If Not (IsCharacterAnAlphaCharacter(ReceivedCustomSCOIDString.Substring(CharacterIndex, 1)) Or IsCharacterANumericCharacter(ReceivedCustomSCOIDString.Substring(CharacterIndex, 1))) Then
-                                                                                ModuleIDIsValid = False
-                                                                            End If
-                                                                        Next
-                                                                    Else
-                                                                        ModuleIDIsValid = False
-                                                                    End If
+                                                                    ReceivedCustomSCOIDString = GetModuleIDForSCOTitle_A_AndCustomModuleID_B(ReceivedSCOTitle, ReceivedCustomSCOIDString)
+                                                                    Dim ModuleIDIsValid As Boolean = (ReceivedCustomSCOIDString <> "")
 
                                                                     'Build the MFO file contents
                                                                     If ModuleIDIsValid = True Then
@@ -890,6 +803,111 @@ Partial Public Class KnowledgeCentreDatabaseAPI
             GetCompleteSeminarAuthorMFOFileStringForSCOTitle_A_AndMasteryScore_B_AndModuleWidth_C_AndModuleHeight_D_AndCustomModuleID_E = ""
         End If
 
+    End Function
+
+
+    ''' <summary>
+    ''' Returns the module ID for a SCO: the custom ID as given, or, when it is "", one built from the
+    ''' title. Gives "" when the ID fails the length or character checks. The MFO and manifest
+    ''' builders share it so that both files carry the same ID.
+    ''' </summary>
+    Private Shared Function GetModuleIDForSCOTitle_A_AndCustomModuleID_B(ByVal ReceivedSCOTitle As String, ByVal ReceivedCustomSCOIDString As String) As String
+
+        'If no custom module ID was given then build one from the title
+        If ReceivedCustomSCOIDString = "" Then
+            ' A title-based ID is the title with the listed
+            ' punctuation and all spaces removed. For example,
+            ' "Fire Safety (Part 2)" becomes "FireSafetyPart2".
+            ' Only this path strips characters; a custom ID
+            ' given by the caller is checked as it stands.
+            ReceivedCustomSCOIDString = ReceivedSCOTitle
+            ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, "`", "")
+            ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, "¬", "")
+            ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, "!", "")
+            ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, """", "")
+            ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, "£", "")
+            ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, "$", "")
+            ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, "%", "")
+            ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, "^", "")
+            ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, "&", "")
+            ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, "*", "")
+            ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, "(", "")
+            ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, ")", "")
+            ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, "-", "")
+            ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, "=", "")
+            ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, "_", "")
+            ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, "+", "")
+            ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, "[", "")
+            ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, "]", "")
+            ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, "{", "")
+            ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, "}", "")
+            ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, ";", "")
+            ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, ":", "")
+            ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, "'", "")
+            ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, "@", "")
+            ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, "#", "")
+            ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, "~", "")
+            ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, ",", "")
+            ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, "<", "")
+            ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, ".", "")
+            ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, ">", "")
+            ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, "/", "")
+            ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, "?", "")
+            ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, "\", "")
+            ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, "|", "")
+            ' Characters not in this list, such as tabs or
+            ' accented letters, stay in the ID. The character
+            ' checks below then decide whether the whole ID is
+            ' accepted.
+            ReceivedCustomSCOIDString = Replace(ReceivedCustomSCOIDString, " ", "")
+            'If nothing is left of the title then use the current ticks instead
+            If ReceivedCustomSCOIDString = "" Then
+                ' If the title was nothing but stripped characters,
+                ' the ID falls back to the tick count of the current
+                ' time. That is a string of digits of at most 19
+                ' characters, so it always fits the 30-character
+                ' limit, and two calls made at different moments get
+                ' different IDs.
+                ReceivedCustomSCOIDString = Now.Ticks.ToString
+            End If
+        End If
+
+        ' Starts as valid and is only ever switched to False
+        ' by a failing character.
+        Dim ModuleIDIsValid As Boolean = True
+
+        'The module ID can be no longer than 30 characters
+        If ReceivedCustomSCOIDString.Length > 30 Then
+            ' Truncation happens before the character check, so
+            ' characters beyond position 30 are never examined.
+            ' Two titles that share their first 30 stripped
+            ' characters give the same module ID.
+            ReceivedCustomSCOIDString = ReceivedCustomSCOIDString.Substring(0, 30)
+        End If
+
+        'Check that every character of the module ID is alphanumeric
+        Dim CharacterIndex As Integer
+        If ReceivedCustomSCOIDString.Length <= 30 Then
+            CharacterIndex = 0
+            For CharacterIndex = 0 To ReceivedCustomSCOIDString.Length - 1
+                ' One character that is neither alphabetic nor
+                ' numeric rejects the whole ID, and the function
+                ' then returns "". A custom ID such as "My_Module"
+                ' is rejected this way, because custom IDs are not
+                ' stripped.
+                If Not (IsCharacterAnAlphaCharacter(ReceivedCustomSCOIDString.Substring(CharacterIndex, 1)) Or IsCharacterANumericCharacter(ReceivedCustomSCOIDString.Substring(CharacterIndex, 1))) Then
+                    ModuleIDIsValid = False
+                End If
+            Next
+        Else
+            ModuleIDIsValid = False
+        End If
+
+        If ModuleIDIsValid = True Then
+            Return ReceivedCustomSCOIDString
+        Else
+            Return ""
+        End If
     End Function
 #End Region
 

@@ -242,7 +242,7 @@ Partial Public Class KnowledgeCentreDatabaseAPI
     ''' from a to z. Nothing, "" and strings longer than one character give False.
     ''' IsEmailAddressValid uses it on the text after the last full stop.
     ''' </summary>
-    Private Shared Function IsCharacterAnAlphaCharacter(ByVal ReceivedCharacter As String) As Boolean
+    Friend Shared Function IsCharacterAnAlphaCharacter(ByVal ReceivedCharacter As String) As Boolean
 
         'Declare variable(s).
         Dim IsAlphaCharacter As Boolean = False
@@ -321,7 +321,7 @@ Partial Public Class KnowledgeCentreDatabaseAPI
     ''' True only for a single character "0" to "9". Nothing, "" and longer strings give False.
     ''' Signs such as "-" and "." also give False, so "-1" and "1.5" are refused.
     ''' </summary>
-    Private Shared Function IsCharacterANumericCharacter(ByVal ReceivedCharacter As String) As Boolean
+    Friend Shared Function IsCharacterANumericCharacter(ByVal ReceivedCharacter As String) As Boolean
 
         'Declare variable(s).
         Dim IsNumericCharacter As Boolean = False

@@ -1,0 +1,143 @@
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' The form's jobs, driven as a user drives them: the form is made as Main makes it (its
+''' constructor is Private), shown, filled in and Generate! clicked.
+''' </summary>
+Public Class FormJobTests
+    Implements IDisposable
+
+    Private ReadOnly Form As IMSManifestGenerator = CType(Activator.CreateInstance(GetType(IMSManifestGenerator), True), IMSManifestGenerator)
+
+    Public Sub New()
+        Form.Show()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Form.Dispose()
+    End Sub
+
+    Private Sub Generate(ByVal Title As String, ByVal LaunchPage As String)
+        Form.IMSManifestTitleTextBox.Text = Title
+        Form.IMSManifestLaunchPageTextBox.Text = LaunchPage
+        Form.GenerateProjectFilesButton.PerformClick()
+    End Sub
+
+    Private Sub ChooseAssessmentWithPassMark(ByVal PassMark As Integer)
+        Form.IMSManifestModuleTypeComboBox.SelectedIndex = 1
+        Form.IMSManifestPassmarkComboBox.SelectedIndex = PassMark
+    End Sub
+
+    Private ReadOnly Property Manifest As String
+        Get
+            Return Form.IMSManifestCompleteFileStringTextBox.Text
+        End Get
+    End Property
+
+    Private ReadOnly Property MFO As String
+        Get
+            Return Form.SeminarAuthorMFOCompleteFileStringTextBox.Text
+        End Get
+    End Property
+
+    <Fact>
+    Public Sub StartsWithTheMainWindowAndItsMenus()
+        Assert.Equal("IMS Manifest Generator", Form.Text)
+        Assert.Equal({"File", "SCORM", "Info"}, Form.Menu.MenuItems.Cast(Of MenuItem).Select(Function(Item) Item.Text).ToArray())
+        Assert.False(Form.GenerateProjectFilesButton.Visible)
+    End Sub
+
+    <Fact>
+    Public Sub GeneratesAScorm12ManifestAndMfoWithTheDefaults()
+        Form.IMSManifestDescriptionRichTextBox.Text = "About fire"
+        Generate("Fire Safety (Part 2)", "index.html")
+
+        Assert.True(Form.IMSManifestCompleteFileStringTextBox.Visible)
+        Assert.Contains("<manifest identifier=""manifest-FireSafetyPart2""", Manifest)
+        Assert.Contains("<title>Fire Safety (Part 2)</title>", Manifest)
+        Assert.Contains("About fire", Manifest)
+        Assert.Contains("href=""index.html""", Manifest)
+        Assert.Contains("<c2lcp:Width>800</c2lcp:Width>", Manifest)
+        Assert.Contains("<c2lcp:Height>600</c2lcp:Height>", Manifest)
+        Assert.Contains("adlcp_rootv1p2.xsd http://www.sumtotalsystems.com/xsd/c2l_cp_rootv1p1 c2l_cp_rootv1p1.xsd""", Manifest)
+        Assert.StartsWith("[Module]" & vbCrLf, MFO)
+        Assert.Contains("ModuleID=FireSafetyPart2" & vbCrLf, MFO)
+        Assert.True(Form.FileSaveIMSManifestMenuItem.Enabled)
+        Assert.True(Form.FileSaveSeminarAuthorMFOMenuItem.Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub MarksTheTitleAndLaunchPageAndShowsGenerateOnlyWhenBothAreValid()
+        Form.IMSManifestTitleTextBox.Text = "Fire Safety"
+        For Each LaunchPage As String In {"index.html", "content/index.html", "page.html?id=3"}
+            Form.IMSManifestLaunchPageTextBox.Text = LaunchPage
+            Assert.True(Form.GenerateProjectFilesButton.Visible, LaunchPage)
+            Assert.Equal(Chr(252).ToString, Form.IMSManifestLaunchPageFeedbackLabel.Text)
+            Assert.Equal(Chr(252).ToString, Form.IMSManifestTitleFeedbackLabel.Text)
+        Next
+
+        Form.IMSManifestLaunchPageTextBox.Text = "/index.html"
+        Assert.False(Form.GenerateProjectFilesButton.Visible)
+        Assert.Equal(Chr(251).ToString, Form.IMSManifestLaunchPageFeedbackLabel.Text)
+
+        Form.IMSManifestLaunchPageTextBox.Text = "index.html"
+        Form.IMSManifestTitleTextBox.Text = ""
+        Assert.False(Form.GenerateProjectFilesButton.Visible)
+        Assert.Equal(Chr(251).ToString, Form.IMSManifestTitleFeedbackLabel.Text)
+    End Sub
+
+    <Fact>
+    Public Sub AnAssessmentCarriesItsPassMarkIntoBothFiles()
+        ChooseAssessmentWithPassMark(80)
+        Generate("Fire Safety", "index.html")
+
+        Assert.Contains("<adlcp:masteryscore>80</adlcp:masteryscore>", Manifest)
+        Assert.Contains("RunMode=2" & vbCrLf & "Passmark=80" & vbCrLf, MFO)
+    End Sub
+
+    <Fact>
+    Public Sub Scorm2004TakesTheMfoModuleIdAndThePassMarkAsItsObjective()
+        Form.SCORMSCORM2004MenuItem.PerformClick()
+        ChooseAssessmentWithPassMark(80)
+        Generate("Fire Safety", "index.html")
+
+        Dim ModuleID As String = KnowledgeCentreDatabaseAPI.GetKey_A_FromSection_B_FromINIFileString_C("ModuleID", "Module", MFO)
+        Assert.Equal("FireSafety", ModuleID)
+        Assert.Contains("<manifest identifier=""manifest-" & ModuleID & """ version=""1.0"" xmlns=""http://www.imsglobal.org/xsd/imscp_v1p1""", Manifest)
+        Assert.Contains("<imsss:minNormalizedMeasure>0.8</imsss:minNormalizedMeasure>", Manifest)
+        Assert.Contains("<c2lcp:ItemData Identifier=""" & ModuleID & """", Manifest)
+    End Sub
+
+    <Fact>
+    Public Sub WithoutTheExtensionsNoC2lcpIsWritten()
+        Form.SCORMUseSumTotalSCORMExtensions.PerformClick()
+        Generate("Fire Safety", "index.html")
+
+        Assert.False(Form.SCORMUseSumTotalSCORMExtensions.Checked)
+        Assert.Contains("<manifest identifier=""manifest-FireSafety""", Manifest)
+        Assert.DoesNotContain("c2lcp", Manifest)
+    End Sub
+
+    <Fact>
+    Public Sub ACustomIdNamesBothFilesAndMustBeAlphanumeric()
+        Form.IMSManifestCustomIDCheckBox.Checked = True
+        Form.IMSManifestCustomIDTextBox.Text = "Module01"
+        Generate("Fire Safety", "index.html")
+
+        Assert.Contains("<manifest identifier=""manifest-Module01""", Manifest)
+        Assert.Contains("ModuleID=Module01" & vbCrLf, MFO)
+
+        Form.IMSManifestCustomIDTextBox.Text = "Module-01"
+        Assert.False(Form.GenerateProjectFilesButton.Visible)
+        Assert.Equal(Chr(251).ToString, Form.IMSManifestCustomIDFeedbackLabel.Text)
+    End Sub
+
+    <Fact>
+    Public Sub AboutShowsVersion1000()
+        'Application.ProductVersion, which About shows, is this attribute of the running program
+        Dim ProductVersion As String = CType(Attribute.GetCustomAttribute(GetType(IMSManifestGenerator).Assembly, GetType(Reflection.AssemblyInformationalVersionAttribute)), Reflection.AssemblyInformationalVersionAttribute).InformationalVersion
+        Assert.Equal("1.0.0.0", ProductVersion)
+        Assert.True(GlobalLibraryDLL.IsAssemblyVersionValid(ProductVersion))
+    End Sub
+
+End Class

@@ -1,0 +1,65 @@
+''' <summary>
+''' The path, file name, URL and version rules that the form's checks and saves rest on.
+''' </summary>
+Public Class GlobalLibraryDLLTests
+
+    <Theory>
+    <InlineData("x:\content\index.html", True)>
+    <InlineData("C:\Course\", True)>
+    <InlineData("/tmp/sco\sub\a.html", True)>
+    <InlineData("", False)>
+    <InlineData("content\index.html", False)>
+    <InlineData("\\server\share\index.html", False)>
+    <InlineData("C:\Course\a|b.html", False)>
+    <InlineData("C:\Course\a:b.html", False)>
+    <InlineData("C:\Course\\index.html", False)>
+    Public Sub IsFilePathValidTakesRootedPathsOnly(ByVal FilePath As String, ByVal Expected As Boolean)
+        Assert.Equal(Expected, GlobalLibraryDLL.IsFilePathValid(FilePath))
+    End Sub
+
+    <Fact>
+    Public Sub IsUNCPathValidNeedsAServerAndAShare()
+        Assert.True(GlobalLibraryDLL.IsUNCPathValid("\\server\share\sub\"))
+        Assert.False(GlobalLibraryDLL.IsUNCPathValid("\\server"))
+        Assert.False(GlobalLibraryDLL.IsUNCPathValid("\\server\sh?re"))
+        Assert.False(GlobalLibraryDLL.IsUNCPathValid("C:\share\sub"))
+        Assert.Equal("", GlobalLibraryDLL.GetFullServerFilePathForUNCPath("\\not-this-machine\share\imsmanifest.xml"))
+    End Sub
+
+    <Fact>
+    Public Sub IsFilenameValidRefusesSeparatorsAndReservedCharacters()
+        Assert.True(GlobalLibraryDLL.IsFilenameValid("Module 01_v2-final.tar.mfo"))
+        For Each BadName As String In {"", "a/b.xml", "a\b.xml", "a:b.xml", "a?.xml", "a*.xml", "a" & vbTab & ".xml"}
+            Assert.False(GlobalLibraryDLL.IsFilenameValid(BadName), BadName)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub SplitsTheFileNameAndExtensionOnEitherSeparator()
+        Assert.Equal("ImsManifest.XML", GlobalLibraryDLL.GetEndFilenameFromCompleteFilePath("C:\Course\ImsManifest.XML"))
+        Assert.Equal("Module01.mfo", GlobalLibraryDLL.GetEndFilenameFromCompleteFilePath("/tmp/out/Module01.mfo"))
+        Assert.Equal("", GlobalLibraryDLL.GetEndFilenameFromCompleteFilePath(Nothing))
+        Assert.Equal(".mfo", GlobalLibraryDLL.GetFileExtensionFromFilename("Module.01.mfo"))
+        Assert.Equal("", GlobalLibraryDLL.GetFileExtensionFromFilename("README"))
+    End Sub
+
+    <Fact>
+    Public Sub IsURLValidTakesAbsoluteHttpUrlsOfUrlCharacters()
+        Assert.True(GlobalLibraryDLL.IsURLValid("http://index.html?id=3"))
+        Assert.True(GlobalLibraryDLL.IsURLValid("http://content/index.html?a=1&b=2"))
+        Assert.False(GlobalLibraryDLL.IsURLValid("http://index page.html?id=3"))
+        Assert.False(GlobalLibraryDLL.IsURLValid("http://index.html?id=<3>"))
+        Assert.False(GlobalLibraryDLL.IsURLValid("ftp://index.html?id=3"))
+        Assert.False(GlobalLibraryDLL.IsURLValid("index.html?id=3"))
+    End Sub
+
+    <Fact>
+    Public Sub IsAssemblyVersionValidTakesTwoToFourNumbers()
+        Assert.True(GlobalLibraryDLL.IsAssemblyVersionValid("1.0"))
+        Assert.True(GlobalLibraryDLL.IsAssemblyVersionValid("1.0.1.0"))
+        For Each BadVersion As String In {"", "1", "1.0.0.0.0", "1..0", "1.0a", "hello", "1.-1"}
+            Assert.False(GlobalLibraryDLL.IsAssemblyVersionValid(BadVersion), BadVersion)
+        Next
+    End Sub
+
+End Class
