@@ -286,12 +286,12 @@ Partial Public Class IMSManifestGenerator
 
                         ' Don't over write - Safeguard
                         If DoesFileExistAtFullServerFilePath(SaveIMSManifestDialog.FileName.ToString) <> True Then
-                            ' The folder is everything before the last backslash. For example,
+                            ' The folder is everything before the last backslash or slash. For example,
                             ' "C:\Course\imsmanifest.xml" gives "C:\Course". The file name is
                             ' passed separately.
                             Dim TargetFolder As String = SaveIMSManifestDialog.FileName.ToString
-                            If TargetFolder.IndexOf("\") <> -1 Then
-                                TargetFolder = TargetFolder.Substring(0, TargetFolder.LastIndexOf("\"))
+                            If TargetFolder.IndexOfAny("\/".ToCharArray) <> -1 Then
+                                TargetFolder = TargetFolder.Substring(0, TargetFolder.LastIndexOfAny("\/".ToCharArray))
                             End If
 
                             ' The name written is the fixed "imsmanifest.xml", not the name typed
@@ -335,8 +335,8 @@ Partial Public Class IMSManifestGenerator
                                 ' but leaves the file ends in the "Unable to overwrite" message.
                                 If DoesFileExistAtFullServerFilePath(SaveIMSManifestDialog.FileName.ToString) <> True Then
                                     Dim TargetFolder As String = SaveIMSManifestDialog.FileName.ToString
-                                    If TargetFolder.IndexOf("\") <> -1 Then
-                                        TargetFolder = TargetFolder.Substring(0, TargetFolder.LastIndexOf("\"))
+                                    If TargetFolder.IndexOfAny("\/".ToCharArray) <> -1 Then
+                                        TargetFolder = TargetFolder.Substring(0, TargetFolder.LastIndexOfAny("\/".ToCharArray))
                                     End If
 
                                     If CreateTextFilename_A_AtFullServerFilePath_B_WithContents_C("imsmanifest.xml", TargetFolder, GetSanitisedNewLineTextStringFromTextString(Me.IMSManifestCompleteFileStringTextBox.Text)) = True Then
@@ -501,11 +501,11 @@ Partial Public Class IMSManifestGenerator
 
                                         ' Don't over write - Safeguard
                                         If DoesFileExistAtFullServerFilePath(SaveSeminarAuthorMFODialog.FileName.ToString) <> True Then
-                                            ' The folder is everything before the last backslash,
+                                            ' The folder is everything before the last backslash or slash,
                                             ' as for the manifest save.
                                             Dim TargetFolder As String = SaveSeminarAuthorMFODialog.FileName.ToString
-                                            If TargetFolder.IndexOf("\") <> -1 Then
-                                                TargetFolder = TargetFolder.Substring(0, TargetFolder.LastIndexOf("\"))
+                                            If TargetFolder.IndexOfAny("\/".ToCharArray) <> -1 Then
+                                                TargetFolder = TargetFolder.Substring(0, TargetFolder.LastIndexOfAny("\/".ToCharArray))
                                             End If
 
                                             ' The written name is built from ModuleID. The exact
@@ -550,8 +550,8 @@ Partial Public Class IMSManifestGenerator
                                                 ' overwrite" message.
                                                 If DoesFileExistAtFullServerFilePath(SaveSeminarAuthorMFODialog.FileName.ToString) <> True Then
                                                     Dim TargetFolder As String = SaveSeminarAuthorMFODialog.FileName.ToString
-                                                    If TargetFolder.IndexOf("\") <> -1 Then
-                                                        TargetFolder = TargetFolder.Substring(0, TargetFolder.LastIndexOf("\"))
+                                                    If TargetFolder.IndexOfAny("\/".ToCharArray) <> -1 Then
+                                                        TargetFolder = TargetFolder.Substring(0, TargetFolder.LastIndexOfAny("\/".ToCharArray))
                                                     End If
 
                                                     If CreateTextFilename_A_AtFullServerFilePath_B_WithContents_C(GetKey_A_FromSection_B_FromINIFileString_C("ModuleID", "Module", SeminarAuthorMFOCompleteFileStringTextBox.Text) & ".mfo", TargetFolder, GetSanitisedNewLineTextStringFromTextString(Me.SeminarAuthorMFOCompleteFileStringTextBox.Text)) = True Then

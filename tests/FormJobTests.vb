@@ -140,4 +140,68 @@ Public Class FormJobTests
         Assert.True(GlobalLibraryDLL.IsAssemblyVersionValid(ProductVersion))
     End Sub
 
+    <Fact>
+    Public Sub ListsEveryScoFolderFileAfterTheResourceMetadata()
+        Dim SCOFolder As String = IO.Path.Combine(IO.Path.GetTempPath(), "sco-" & Guid.NewGuid.ToString("N"))
+        IO.Directory.CreateDirectory(IO.Path.Combine(SCOFolder, "media", "clips"))
+        For Each RelativePath As String In {"index.html", "imsmanifest.xml", "media/a&b.png", "media/clips/intro.mp4"}
+            IO.File.WriteAllText(IO.Path.Combine(SCOFolder, RelativePath), "")
+        Next
+        Try
+            Form.IMSManifestFatManifestCheckBox.Checked = True
+            Form.IMSManifestFatManifestSCOFolderFilePathTextBox.Text = SCOFolder
+            Generate("Fire Safety", "index.html")
+
+            Dim Lines As String() = Manifest.Split({vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries)
+            Dim ResourceMetadataEnd As Integer = Array.LastIndexOf(Lines, vbTab & vbTab & vbTab & "</metadata>")
+            Assert.Equal({"<file href=""index.html""/>", "<file href=""media/a&amp;b.png""/>", "<file href=""media/clips/intro.mp4""/>", "</resource>"}, Lines.Skip(ResourceMetadataEnd + 1).Take(4).Select(Function(Line) Line.Trim).ToArray())
+            Assert.Contains("<c2lcp:ItemDataExtra>", Manifest)
+        Finally
+            IO.Directory.Delete(SCOFolder, True)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub NewProjectWithNothingEnteredResetsWithoutAsking()
+        Form.IMSManifestModuleWidthComboBox.SelectedIndex = 0
+        ChooseAssessmentWithPassMark(90)
+        Form.IMSManifestFatManifestCheckBox.Checked = True
+
+        Form.FileNewProjectMenuItem.PerformClick()
+
+        Assert.Equal("800", Form.IMSManifestModuleWidthComboBox.Text)
+        Assert.Equal("600", Form.IMSManifestModuleHeightComboBox.Text)
+        Assert.Equal("Learning", Form.IMSManifestModuleTypeComboBox.Text)
+        Assert.Equal("75", Form.IMSManifestPassmarkComboBox.Text)
+        Assert.False(Form.IMSManifestPassmarkComboBox.Visible)
+        Assert.False(Form.IMSManifestFatManifestCheckBox.Checked)
+        Assert.False(Form.IMSManifestFatManifestSCOFolderFilePathTextBox.Visible)
+        Assert.False(Form.GenerateProjectFilesButton.Visible)
+    End Sub
+
+    <Fact>
+    Public Sub TheEditMenusActOnTheirBoxes()
+        Form.IMSManifestTitleTextBox.Text = "Fire Safety"
+        Form.IMSManifestTitleTextBoxContextMenuStripSelectAllToolStripMenuItem.PerformClick()
+        Assert.Equal("Fire Safety", Form.IMSManifestTitleTextBox.SelectedText)
+        Form.IMSManifestTitleTextBoxContextMenuStripCopyToolStripMenuItem.PerformClick()
+
+        'Opening sets each item by the selection, the undo history and the clipboard
+        Form.IMSManifestTitleTextBoxContextMenuStrip.Show(Form.IMSManifestTitleTextBox, Drawing.Point.Empty)
+        Assert.True(Form.IMSManifestTitleTextBoxContextMenuStripCutToolStripMenuItem.Enabled)
+        Assert.True(Form.IMSManifestTitleTextBoxContextMenuStripPasteToolStripMenuItem.Enabled)
+        Assert.False(Form.IMSManifestTitleTextBoxContextMenuStripSelectAllToolStripMenuItem.Enabled)
+        Form.IMSManifestTitleTextBoxContextMenuStrip.Close()
+
+        Form.IMSManifestTitleTextBoxContextMenuStripCutToolStripMenuItem.PerformClick()
+        Assert.Equal("", Form.IMSManifestTitleTextBox.Text)
+        Form.IMSManifestLaunchPageTextBoxContextMenuStripPasteToolStripMenuItem.PerformClick()
+        Assert.Equal("Fire Safety", Form.IMSManifestLaunchPageTextBox.Text)
+
+        Form.IMSManifestDescriptionRichTextBox.Text = "About fire"
+        Form.IMSManifestDescriptionRichTextBoxContextMenuStripSelectAllToolStripMenuItem.PerformClick()
+        Form.IMSManifestDescriptionRichTextBoxContextMenuStripDeleteToolStripMenuItem.PerformClick()
+        Assert.Equal("", Form.IMSManifestDescriptionRichTextBox.Text)
+    End Sub
+
 End Class

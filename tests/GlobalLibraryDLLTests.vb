@@ -62,4 +62,22 @@ Public Class GlobalLibraryDLLTests
         Next
     End Sub
 
+    <Fact>
+    Public Sub WritesOverwritesAndDeletesTextFiles()
+        Dim Folder As String = IO.Path.Combine(IO.Path.GetTempPath(), "save-" & Guid.NewGuid.ToString("N"))
+        IO.Directory.CreateDirectory(Folder)
+        Try
+            Dim SavedFile As String = IO.Path.Combine(Folder, "imsmanifest.xml")
+            Assert.True(GlobalLibraryDLL.CreateTextFilename_A_AtFullServerFilePath_B_WithContents_C("imsmanifest.xml", Folder, "first"))
+            Assert.True(GlobalLibraryDLL.CreateTextFilename_A_AtFullServerFilePath_B_WithContents_C("imsmanifest.xml", Folder, "<a/>" & vbCrLf))
+            Assert.Equal("<a/>" & vbCrLf, IO.File.ReadAllText(SavedFile))
+            Assert.True(GlobalLibraryDLL.DoesFileExistAtFullServerFilePath(SavedFile))
+            Assert.True(GlobalLibraryDLL.DeleteFileAtFullServerFilePath(SavedFile))
+            Assert.False(GlobalLibraryDLL.DoesFileExistAtFullServerFilePath(SavedFile))
+            Assert.False(GlobalLibraryDLL.CreateTextFilename_A_AtFullServerFilePath_B_WithContents_C("imsmanifest.xml", IO.Path.Combine(Folder, "missing"), "x"))
+        Finally
+            IO.Directory.Delete(Folder, True)
+        End Try
+    End Sub
+
 End Class
