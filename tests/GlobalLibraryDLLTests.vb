@@ -80,4 +80,25 @@ Public Class GlobalLibraryDLLTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub FetchesTheCurrentVersionThroughTheProxyAndNothingWhenNoneAnswers()
+        Dim PortFinder As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        PortFinder.Start()
+        Dim Port As Integer = CType(PortFinder.LocalEndpoint, Net.IPEndPoint).Port
+        PortFinder.Stop()
+
+        'The stand-in update server, reached as the program reaches it: as the HTTP proxy
+        Dim UpdateServerStart As New ProcessStartInfo("mono", """" & IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "UpdateServer.exe") & """ " & Port & " 1.0.1.0") With {.UseShellExecute = False, .RedirectStandardOutput = True}
+        Dim UpdateServer As Process = Process.Start(UpdateServerStart)
+        Net.WebRequest.DefaultWebProxy = New Net.WebProxy("http://127.0.0.1:" & Port)
+        Try
+            UpdateServer.StandardOutput.ReadLine()
+            Assert.Equal("1.0.1.0", GlobalLibraryDLL.GetRemoteFileInStringFormat("http://currentversion.manifest-author.example/"))
+        Finally
+            UpdateServer.Kill()
+            UpdateServer.WaitForExit()
+        End Try
+        Assert.Equal("", GlobalLibraryDLL.GetRemoteFileInStringFormat("http://currentversion.manifest-author.example/"))
+    End Sub
+
 End Class
