@@ -451,11 +451,11 @@ Partial Public Class KnowledgeCentreDatabaseAPI
         TheDatabaseConnection.Open()
 
         '----Perform an SQL selection on the given IT_LC3_USER table database
-        Dim TheSelectionString As String = "SELECT COUNT(*) AS [MatchingEmailAddressCount] FROM IT_LC3_USER WHERE LOWER(email) LIKE ?"
+        Dim TheSelectionString As String = "SELECT COUNT(*) AS [MatchingEmailAddressCount] FROM IT_LC3_USER WHERE LOWER(email) = ?"
         ' OLE DB binds parameters by position to each ? placeholder, so the name given to
         ' AddWithValue plays no part in matching. Any placeholder added to the query needs a
-        ' parameter added in the same order. No wildcard is put around the value, so LIKE compares
-        ' against the whole address.
+        ' parameter added in the same order. The value is compared with "=", against the whole
+        ' address.
         Dim TheDatabaseCommand As New OleDbCommand(TheSelectionString, TheDatabaseConnection)
         ' The value is HTML-encoded, then trimmed, then lower-cased, and compared against the
         ' lower-cased stored email. A match therefore needs the stored address to hold the same

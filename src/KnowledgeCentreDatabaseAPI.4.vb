@@ -798,10 +798,8 @@ Partial Public Class KnowledgeCentreDatabaseAPI
     End Function
 
     ''' <summary>
-    ''' True when at least one user type code matches the given code. The value is used as a LIKE
-    ''' pattern, so any wildcard characters the provider recognises in it act as wildcards. Without
-    ''' them, LIKE behaves as an equality test. Nothing and "" both return False before any
-    ''' connection is opened.
+    ''' True when at least one user type code equals the given code. Nothing and "" both return
+    ''' False before any connection is opened.
     ''' </summary>
     Public Shared Function IsThereAKnowledgeCentreUserTypeWithUserTypeCode(ReceivedUserTypeCode As String) As Boolean
 
@@ -819,7 +817,7 @@ Partial Public Class KnowledgeCentreDatabaseAPI
 
         'create SQL
 
-        SQL = "SELECT COUNT(*) AS [MatchingUserTypeCodeCount] FROM IT_LC3_USER_TYPE WHERE UPPER(user_type_code) LIKE ?"
+        SQL = "SELECT COUNT(*) AS [MatchingUserTypeCodeCount] FROM IT_LC3_USER_TYPE WHERE UPPER(user_type_code) = ?"
 
 
         'create command

@@ -296,11 +296,10 @@ Partial Public Class KnowledgeCentreDatabaseAPI
                 Dim GetReader As OleDbDataReader
                 Dim GetCommand As OleDbCommand
 
-                ' The address is passed as a parameter, not joined into the SQL. LIKE with no
-                ' added wildcards works as an equality test, except that any "_" or "%" inside the
-                ' address matches as a wildcard. TOP 1 keeps just the first matching row when
-                ' several rows share an address.
-                Dim StringSQL As String = "SELECT TOP 1 user_id FROM IT_LC3_USER" & " WHERE LOWER(email)" & " LIKE" & " ?"
+                ' The address is passed as a parameter, not joined into the SQL, and compared with
+                ' "=", so a "_" inside it matches only itself. TOP 1 keeps just the first matching
+                ' row when several rows share an address.
+                Dim StringSQL As String = "SELECT TOP 1 user_id FROM IT_LC3_USER" & " WHERE LOWER(email)" & " =" & " ?"
                 GetCommand = New OleDbCommand(StringSQL, KnowledgeCentreDatabaseAPIGlobalConnection)
                 ' OleDb binds "?" placeholders by position, so "@email" is only a label. The bound
                 ' value is the HTML-encoded address, trimmed and lower-cased after encoding. It

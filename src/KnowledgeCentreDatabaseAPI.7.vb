@@ -413,7 +413,7 @@ Partial Public Class KnowledgeCentreDatabaseAPI
                     ' match ignores case. This must agree with
                     ' IsThereAKnowledgeCentreGroupCategoryWithName, which guards this lookup with
                     ' the same condition.
-                    Dim SelectString As String = "SELECT TOP 1 [IT_LC3_GROUP_CATEGORY].[group_category_id] FROM [IT_LC3_GROUP_CATEGORY] WHERE LOWER([IT_LC3_GROUP_CATEGORY].[name]) LIKE ?"
+                    Dim SelectString As String = "SELECT TOP 1 [IT_LC3_GROUP_CATEGORY].[group_category_id] FROM [IT_LC3_GROUP_CATEGORY] WHERE LOWER([IT_LC3_GROUP_CATEGORY].[name]) = ?"
                     KnowledgeCentreDatabaseCommand = New OleDb.OleDbCommand(SelectString, KnowledgeCentreDatabaseConnection)
                     ' OleDb binds "?" placeholders by position, not by name. "@name" is only a
                     ' label, so a "?" added earlier in the text needs its parameter added earlier
@@ -482,7 +482,7 @@ Partial Public Class KnowledgeCentreDatabaseAPI
                                     ' The name is passed as a parameter. The category ID is
                                     ' concatenated into the text only after the checks above have
                                     ' proven it a positive Integer of an existing category.
-                                    Dim SelectString As String = "SELECT TOP 1 [IT_LC3_GROUP].[group_id] FROM [IT_LC3_GROUP] WHERE LOWER([IT_LC3_GROUP].[name]) LIKE ? AND [IT_LC3_GROUP].[group_category_id]=" & ReceivedGroupCategoryID
+                                    Dim SelectString As String = "SELECT TOP 1 [IT_LC3_GROUP].[group_id] FROM [IT_LC3_GROUP] WHERE LOWER([IT_LC3_GROUP].[name]) = ? AND [IT_LC3_GROUP].[group_category_id]=" & ReceivedGroupCategoryID
                                     KnowledgeCentreDatabaseCommand = New OleDb.OleDbCommand(SelectString, KnowledgeCentreDatabaseConnection)
                                     KnowledgeCentreDatabaseCommand.Parameters.AddWithValue("@name", ReceivedGroupName.ToLower)
                                     Dim KnowledgeCentreDatabaseDataReader As System.Data.OleDb.OleDbDataReader
@@ -557,7 +557,7 @@ Partial Public Class KnowledgeCentreDatabaseAPI
                                 Dim KnowledgeCentreDatabaseConnection As New System.Data.OleDb.OleDbConnection(KnowledgeCentreDatabaseAPIGlobalConnectionString)
                                 KnowledgeCentreDatabaseConnection.Open()
                                 Dim KnowledgeCentreDatabaseCommand As System.Data.OleDb.OleDbCommand
-                                Dim SelectString As String = "SELECT COUNT(*) AS [MatchingKnowledgeCentreGroupCount] FROM [IT_LC3_GROUP] WHERE LOWER([IT_LC3_GROUP].[name]) LIKE ? AND [IT_LC3_GROUP].[group_category_id]=" & ReceivedGroupCategoryID
+                                Dim SelectString As String = "SELECT COUNT(*) AS [MatchingKnowledgeCentreGroupCount] FROM [IT_LC3_GROUP] WHERE LOWER([IT_LC3_GROUP].[name]) = ? AND [IT_LC3_GROUP].[group_category_id]=" & ReceivedGroupCategoryID
                                 KnowledgeCentreDatabaseCommand = New OleDb.OleDbCommand(SelectString, KnowledgeCentreDatabaseConnection)
                                 KnowledgeCentreDatabaseCommand.Parameters.AddWithValue("@name", ReceivedGroupName.ToLower)
                                 Dim KnowledgeCentreDatabaseDataReader As System.Data.OleDb.OleDbDataReader
@@ -686,7 +686,7 @@ Partial Public Class KnowledgeCentreDatabaseAPI
                 Dim KnowledgeCentreDatabaseCommand As System.Data.OleDb.OleDbCommand
                 ' COUNT(*) means a duplicate name, including one that differs only in case, still
                 ' gives True.
-                Dim SelectString As String = "SELECT COUNT(*) AS [MatchingKnowledgeCentreGroupCategoryCount] FROM [IT_LC3_GROUP_CATEGORY] WHERE LOWER([IT_LC3_GROUP_CATEGORY].[name]) LIKE ?"
+                Dim SelectString As String = "SELECT COUNT(*) AS [MatchingKnowledgeCentreGroupCategoryCount] FROM [IT_LC3_GROUP_CATEGORY] WHERE LOWER([IT_LC3_GROUP_CATEGORY].[name]) = ?"
                 KnowledgeCentreDatabaseCommand = New OleDb.OleDbCommand(SelectString, KnowledgeCentreDatabaseConnection)
                 KnowledgeCentreDatabaseCommand.Parameters.AddWithValue("@name", ReceivedGroupCategoryName.ToLower)
                 Dim KnowledgeCentreDatabaseDataReader As System.Data.OleDb.OleDbDataReader

@@ -200,6 +200,8 @@ Public Class KnowledgeCentreDatabaseAPITests
             Assert.Equal(0, API.GetUserIDForKnowledgeCentreUserWithEmailAddress(BadAddress))
         Next
         Assert.Equal(2, API.GetUserIDForKnowledgeCentreUserWithEmailAddress("bob@example.com"))
+        'An "_" in an address matches only itself, not the other user's "1" in its place
+        Assert.Equal(6, API.GetUserIDForKnowledgeCentreUserWithEmailAddress("dan_lee@example.com"))
     End Sub
 
     <Fact>

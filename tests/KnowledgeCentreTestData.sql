@@ -4,6 +4,7 @@ INSERT INTO IT_LC3_USER VALUES (1, 'Ann', 'Smith', 'Ann.Smith@Example.com', 'pw1
 INSERT INTO IT_LC3_USER VALUES (2, 'Bob', 'Jones', 'bob@example.com', 'pw2', 'bjones', 'E200', 'learner', 0, 10, 0);
 INSERT INTO IT_LC3_USER VALUES (3, 'Cat', 'Brown', 'cat@example.com', 'pw3', 'cbrown', 'E300', 'learner', 1, 11, NULL);
 INSERT INTO IT_LC3_USER VALUES (4, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL);
+INSERT INTO IT_LC3_USER (user_id, email) VALUES (5, 'dan1lee@example.com'), (6, 'dan_lee@example.com');
 INSERT INTO IT_LC3_USER_TYPE VALUES ('admin'), ('learner');
 INSERT INTO IT_LC3_GROUP_CATEGORY VALUES (30, 'Safety');
 INSERT INTO IT_LC3_GROUP VALUES (20, 'Fire Wardens', 30);
