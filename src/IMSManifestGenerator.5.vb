@@ -33,9 +33,10 @@ Partial Public Class IMSManifestGenerator
 
                     For LineCounter = 0 To (FileLines.Length - 1)
                         FileLines(LineCounter) = Replace(FileLines(LineCounter), vbCr, "")
-                        ' A bare LF inside a piece is removed rather than kept as a break, so "b"
-                        ' LF "c" after a CRLF joins into "bc".
-                        FileLines(LineCounter) = Replace(FileLines(LineCounter), vbLf, "")
+                        ' The LFs that open a piece follow a CR and are removed; a bare LF inside
+                        ' a piece becomes a CRLF break, so "b" LF "c" stays two lines.
+                        If LineCounter > 0 Then FileLines(LineCounter) = FileLines(LineCounter).TrimStart(vbLf)
+                        FileLines(LineCounter) = Replace(FileLines(LineCounter), vbLf, vbNewLine)
 
                         ' Breaks go between pieces only, so no extra break is added; a trailing
                         ' CRLF leaves an empty last piece and is kept.

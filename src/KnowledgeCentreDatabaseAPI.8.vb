@@ -38,10 +38,11 @@ Partial Public Class KnowledgeCentreDatabaseAPI
                                         Dim IsChildCodeNode As Boolean = False
                                         If xpathIterator.Current.HasChildren = True Then
                                             If xpathIterator.Current.HasAttributes = True Then
-                                                ' Only the first attribute is checked, so an entry
-                                                ' whose "code" attribute is not first is never
-                                                ' matched.
+                                                ' The attributes are stepped through until "code"
+                                                ' is found, wherever it stands on the element.
                                                 xpathIterator.Current.MoveToFirstAttribute()
+                                                While xpathIterator.Current.Name.Trim.ToLower <> "code" AndAlso xpathIterator.Current.MoveToNextAttribute()
+                                                End While
                                                 If xpathIterator.Current.Name.Trim.ToLower = "code" Then
                                                     ' Both sides are trimmed and lowercased, so code "
                                                     ' Intro " matches "intro".
