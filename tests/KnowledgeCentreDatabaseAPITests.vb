@@ -1,5 +1,22 @@
 Imports API = KnowledgeCentreDatabaseAPI
 
+<Assembly: TestFramework("KnowledgeCentreTestFramework", "IMSManifestGenerator.Tests")>
+
+''' <summary>
+''' xunit's own framework, which first gives System.Web its encoder: under Mono the first
+''' HtmlEncode, whichever test makes it, otherwise looks the encoder up through System.Web's
+''' configuration, which then takes over from this assembly's config and loses its appSettings.
+''' </summary>
+Public Class KnowledgeCentreTestFramework
+    Inherits Sdk.XunitTestFramework
+
+    Public Sub New(ByVal MessageSink As Abstractions.IMessageSink)
+        MyBase.New(MessageSink)
+        System.Web.Util.HttpEncoder.Current = New System.Web.Util.HttpEncoder()
+    End Sub
+
+End Class
+
 ''' <summary>
 ''' Makes the SQLite database named in this assembly's config from the shipped schema and
 ''' KnowledgeCentreTestData.sql, once for all the tests below.
@@ -7,10 +24,6 @@ Imports API = KnowledgeCentreDatabaseAPI
 Public Class KnowledgeCentreDatabase
 
     Public Sub New()
-        'Under Mono the first HtmlEncode looks its encoder up through System.Web's configuration,
-        'which then takes over from this assembly's config and loses its appSettings
-        System.Web.Util.HttpEncoder.Current = New System.Web.Util.HttpEncoder()
-
         Dim ConnectionString As String = Configuration.ConfigurationManager.AppSettings("KnowledgeCentreDatabaseAPIGlobalConnectionString")
         IO.File.Delete(New Mono.Data.Sqlite.SqliteConnectionStringBuilder(ConnectionString).DataSource)
         Dim TestFolder As String = AppDomain.CurrentDomain.BaseDirectory
