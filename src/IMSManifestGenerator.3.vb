@@ -1,4 +1,0 @@
-Partial Public Class IMSManifestGenerator
-    Inherits System.Windows.Forms.Form
-
-End Class
