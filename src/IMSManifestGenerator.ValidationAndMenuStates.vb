@@ -381,11 +381,11 @@ Partial Public Class IMSManifestGenerator
 
         ' The clipboard is read at opening time, so Paste reflects whatever another application
         ' placed there most recently.
-        Dim IDataObjectObjectInstance As IDataObject = Clipboard.GetDataObject()
+        Dim ClipboardDataObject As IDataObject = Clipboard.GetDataObject()
 
         ' Only data available as DataFormats.Text enables Paste. Other clipboard formats leave it
         ' disabled.
-        If IDataObjectObjectInstance.GetDataPresent(DataFormats.Text) Then
+        If ClipboardDataObject.GetDataPresent(DataFormats.Text) Then
 
             IMSManifestTitleTextBoxContextMenuStripPasteToolStripMenuItem.Enabled = True
 
@@ -440,9 +440,9 @@ Partial Public Class IMSManifestGenerator
             IMSManifestDescriptionRichTextBoxContextMenuStripDeleteToolStripMenuItem.Enabled = False
         End If
 
-        Dim IDataObjectObjectInstance As IDataObject = Clipboard.GetDataObject()
+        Dim ClipboardDataObject As IDataObject = Clipboard.GetDataObject()
 
-        If IDataObjectObjectInstance.GetDataPresent(DataFormats.Text) Then
+        If ClipboardDataObject.GetDataPresent(DataFormats.Text) Then
 
             IMSManifestDescriptionRichTextBoxContextMenuStripPasteToolStripMenuItem.Enabled = True
 
@@ -489,9 +489,9 @@ Partial Public Class IMSManifestGenerator
             IMSManifestLaunchPageTextBoxContextMenuStripDeleteToolStripMenuItem.Enabled = False
         End If
 
-        Dim IDataObjectObjectInstance As IDataObject = Clipboard.GetDataObject()
+        Dim ClipboardDataObject As IDataObject = Clipboard.GetDataObject()
 
-        If IDataObjectObjectInstance.GetDataPresent(DataFormats.Text) Then
+        If ClipboardDataObject.GetDataPresent(DataFormats.Text) Then
 
             IMSManifestLaunchPageTextBoxContextMenuStripPasteToolStripMenuItem.Enabled = True
 
@@ -544,9 +544,9 @@ Partial Public Class IMSManifestGenerator
             IMSManifestLaunchDataRichTextBoxContextMenuStripDeleteToolStripMenuItem.Enabled = False
         End If
 
-        Dim IDataObjectObjectInstance As IDataObject = Clipboard.GetDataObject()
+        Dim ClipboardDataObject As IDataObject = Clipboard.GetDataObject()
 
-        If IDataObjectObjectInstance.GetDataPresent(DataFormats.Text) Then
+        If ClipboardDataObject.GetDataPresent(DataFormats.Text) Then
 
             IMSManifestLaunchDataRichTextBoxContextMenuStripPasteToolStripMenuItem.Enabled = True
 
@@ -593,9 +593,9 @@ Partial Public Class IMSManifestGenerator
             IMSManifestCustomIDTextBoxContextMenuStripDeleteToolStripMenuItem.Enabled = False
         End If
 
-        Dim IDataObjectObjectInstance As IDataObject = Clipboard.GetDataObject()
+        Dim ClipboardDataObject As IDataObject = Clipboard.GetDataObject()
 
-        If IDataObjectObjectInstance.GetDataPresent(DataFormats.Text) Then
+        If ClipboardDataObject.GetDataPresent(DataFormats.Text) Then
 
             IMSManifestCustomIDTextBoxContextMenuStripPasteToolStripMenuItem.Enabled = True
 

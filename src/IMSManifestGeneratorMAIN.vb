@@ -59,7 +59,7 @@ Partial Public Class IMSManifestGenerator
                                                     Dim TheFatManifestXMLStringToAppend As String : TheFatManifestXMLStringToAppend = ""
 
                                                     'Next cycle thru all the files in the Array List & capture their filename for storage into the Manifest File
-                                                    Dim TheValidFullServerFilePathArrayList As Boolean : TheValidFullServerFilePathArrayList = False 'SET THIS Flag to StandBy to be used when playing with the Array List
+                                                    Dim TheFullServerFilePathArrayListHasABadPath As Boolean : TheFullServerFilePathArrayListHasABadPath = False 'SET THIS Flag to StandBy to be used when playing with the Array List
                                                     ' If every file is skipped, the append string stays
                                                     ' empty and the conversion still returns True
                                                     ' without adding any file entries.
@@ -96,26 +96,26 @@ Partial Public Class IMSManifestGenerator
                                                                                 If (TheFullServerFilePathArrayList.Item(TheLoopPosition) <> "") Then
                                                                                     TheFatManifestXMLStringToAppend = TheFatManifestXMLStringToAppend & vbNewLine & vbTab & vbTab & vbTab & "<file href=" & Chr(34) & HttpUtility.HtmlEncode(CType(TheFullServerFilePathArrayList.Item(TheLoopPosition), String)) & Chr(34) & "/>"
                                                                                 Else
-                                                                                    TheValidFullServerFilePathArrayList = True
+                                                                                    TheFullServerFilePathArrayListHasABadPath = True
                                                                                 End If
                                                                             Else
-                                                                                TheValidFullServerFilePathArrayList = True
+                                                                                TheFullServerFilePathArrayListHasABadPath = True
                                                                             End If
                                                                         End If
                                                                     End If
                                                                 Else
-                                                                    TheValidFullServerFilePathArrayList = True
+                                                                    TheFullServerFilePathArrayListHasABadPath = True
                                                                 End If
                                                             Else
-                                                                TheValidFullServerFilePathArrayList = True
+                                                                TheFullServerFilePathArrayListHasABadPath = True
                                                             End If
                                                         Else
-                                                            TheValidFullServerFilePathArrayList = True
+                                                            TheFullServerFilePathArrayListHasABadPath = True
                                                         End If
                                                     Next TheLoopPosition
 
                                                     'Now that we've examined all the Files in the Full Server File Path Array List, make sure we didn't get a bad Full Server File Path & export out the String SCO Files XML
-                                                    If (TheValidFullServerFilePathArrayList = False) Then
+                                                    If (TheFullServerFilePathArrayListHasABadPath = False) Then
                                                         'Now before adding the SCO Files to the IMS Manifest Content make sure they actually exist!!!
                                                         If (IMSManifestCompleteFileStringTextBox.Text.IndexOf(vbNewLine) <> -1) Then
                                                             'Next, make sure the IMS Manifest String has more than 6 lines of code, if it doesn't then the Manifest file is invalid, therefore exit the method & don't change the Manifest String!

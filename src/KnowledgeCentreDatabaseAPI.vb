@@ -42,8 +42,9 @@ Partial Public Class KnowledgeCentreDatabaseAPI
         Dim ValidCharactersArray(39) As String
         Dim ValidCharVariable As Integer = 0
         Dim CharVariable As Integer = 0
-        ' A is 0 while the current character has matched nothing in the list and -1 once it has.
-        Dim A As Integer = 0
+        ' CharacterMatched is 0 while the current character has matched nothing in the list and -1
+        ' once it has.
+        Dim CharacterMatched As Integer = 0
         Dim AtCount As Integer = 0
 
         'Get the array of valid characters that can be in an e-mail address.
@@ -100,18 +101,18 @@ Partial Public Class KnowledgeCentreDatabaseAPI
 
                     'Loop through each character in the e-mail address.
                     For CharVariable = 0 To ReceivedEmailAddress.Length - 1
-                        A = 0
+                        CharacterMatched = 0
                         'Loop through each character in the array of valid characters.
                         For ValidCharVariable = 0 To ValidCharactersArray.Length - 1
                             'Determine whether or not the current character is the same as the current character in the Valid array.
                             If ReceivedEmailAddress.Substring(CharVariable, 1) = ValidCharactersArray(ValidCharVariable) Then
-                                'Turn the A value on, to indicate that the current character is valid.
-                                A = -1
+                                'Turn the CharacterMatched value on, to indicate that the current character is valid.
+                                CharacterMatched = -1
                             End If
                         Next
 
                         'Determine whether or not the current character was not found in the array of valid characters.
-                        If A = 0 Then
+                        If CharacterMatched = 0 Then
                             ' The loop carries on after a bad character, and nothing later sets
                             ' the flag back to True. One character outside the list is therefore
                             ' enough for a False result, whatever the layout checks find.
@@ -430,7 +431,7 @@ Partial Public Class KnowledgeCentreDatabaseAPI
         Dim ValidCharactersArray(38) As String
         Dim ValidCharVariable As Integer = 0
         Dim CharVariable As Integer = 0
-        Dim A As Integer = 0
+        Dim CharacterMatched As Integer = 0
 
         'Get the array of valid characters that can be in a table name.
         ValidCharactersArray(0) = "a"
@@ -483,21 +484,21 @@ Partial Public Class KnowledgeCentreDatabaseAPI
 
                     'Loop through each character in the Table Name.
                     For CharVariable = 0 To ReceivedTableName.Length - 1
-                        ' A goes back to 0 for each character and becomes -1 when that character
-                        ' matches any entry. If it is still 0 after the inner loop, the character
-                        ' is not allowed.
-                        A = 0
+                        ' CharacterMatched goes back to 0 for each character and becomes -1 when
+                        ' that character matches any entry. If it is still 0 after the inner loop,
+                        ' the character is not allowed.
+                        CharacterMatched = 0
                         'Loop through each character in the array of valid characters.
                         For ValidCharVariable = 0 To ValidCharactersArray.Length - 1
                             'Determine whether or not the current character is the same as the current character in the Valid array.
                             If ReceivedTableName.Substring(CharVariable, 1) = ValidCharactersArray(ValidCharVariable) Then
-                                'Turn the A value on, to indicate that the current character is valid.
-                                A = -1
+                                'Turn the CharacterMatched value on, to indicate that the current character is valid.
+                                CharacterMatched = -1
                             End If
                         Next
 
                         'Determine whether or not the current character was not found in the array of valid characters.
-                        If A = 0 Then
+                        If CharacterMatched = 0 Then
                             ' Later checks only clear the flag, so one bad character decides the
                             ' result.
                             TableNameValid = False
@@ -552,7 +553,7 @@ Partial Public Class KnowledgeCentreDatabaseAPI
         Dim ValidCharactersArray(38) As String
         Dim ValidCharVariable As Integer = 0
         Dim CharVariable As Integer = 0
-        Dim A As Integer = 0
+        Dim CharacterMatched As Integer = 0
 
         'Get the array of valid characters that can be in a column name.
         ValidCharactersArray(0) = "a"
@@ -605,20 +606,20 @@ Partial Public Class KnowledgeCentreDatabaseAPI
 
                     'Loop through each character in the Column Name.
                     For CharVariable = 0 To ReceivedColumnName.Length - 1
-                        ' A is reset for each character, so a match on an earlier character cannot
-                        ' carry over to this one.
-                        A = 0
+                        ' CharacterMatched is reset for each character, so a match on an earlier
+                        ' character cannot carry over to this one.
+                        CharacterMatched = 0
                         'Loop through each character in the array of valid characters.
                         For ValidCharVariable = 0 To ValidCharactersArray.Length - 1
                             'Determine whether or not the current character is the same as the current character in the Valid array.
                             If ReceivedColumnName.Substring(CharVariable, 1) = ValidCharactersArray(ValidCharVariable) Then
-                                'Turn the A value on, to indicate that the current character is valid.
-                                A = -1
+                                'Turn the CharacterMatched value on, to indicate that the current character is valid.
+                                CharacterMatched = -1
                             End If
                         Next
 
                         'Determine whether or not the current character was not found in the array of valid characters.
-                        If A = 0 Then
+                        If CharacterMatched = 0 Then
                             ColumnNameValid = False
                         End If
                     Next
