@@ -259,12 +259,12 @@ Partial Public Class IMSManifestGenerator
         If SaveIMSManifestDialog.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
 
             ' Convert UNC Network Path To Drive Location if found
-            If IsFilePathValid(SaveIMSManifestDialog.FileName.ToString) = False Then
+            If IsFilePathValid(SaveIMSManifestDialog.FileName) = False Then
                 ' A UNC path is swapped for the server path only when the mapped result is
                 ' non-empty and itself valid. Otherwise the UNC path is kept and rejected by the
                 ' UNC branch further down.
-                If IsUNCPathValid(SaveIMSManifestDialog.FileName.ToString) = True Then
-                    Dim ServerFilePath As String = GetFullServerFilePathForUNCPath(SaveIMSManifestDialog.FileName.ToString)
+                If IsUNCPathValid(SaveIMSManifestDialog.FileName) = True Then
+                    Dim ServerFilePath As String = GetFullServerFilePathForUNCPath(SaveIMSManifestDialog.FileName)
                     If ServerFilePath <> Nothing Then
                         If ServerFilePath <> "" Then
                             If IsFilePathValid(ServerFilePath) = True Then
@@ -276,20 +276,20 @@ Partial Public Class IMSManifestGenerator
             End If
 
             ' Check file path is valid
-            If IsFilePathValid(SaveIMSManifestDialog.FileName.ToString) = True Then
+            If IsFilePathValid(SaveIMSManifestDialog.FileName) = True Then
 
                 ' Check filename is valid
-                If IsFilenameValid(GetEndFilenameFromCompleteFilePath(SaveIMSManifestDialog.FileName.ToString).ToLower) = True Then
+                If IsFilenameValid(GetEndFilenameFromCompleteFilePath(SaveIMSManifestDialog.FileName).ToLower) = True Then
 
                     ' Check filename is correct
-                    If GetEndFilenameFromCompleteFilePath(SaveIMSManifestDialog.FileName.ToString).ToLower = "imsmanifest.xml" Then
+                    If GetEndFilenameFromCompleteFilePath(SaveIMSManifestDialog.FileName).ToLower = "imsmanifest.xml" Then
 
                         ' Don't over write - Safeguard
-                        If DoesFileExistAtFullServerFilePath(SaveIMSManifestDialog.FileName.ToString) <> True Then
+                        If DoesFileExistAtFullServerFilePath(SaveIMSManifestDialog.FileName) <> True Then
                             ' The folder is everything before the last backslash or slash. For example,
                             ' "C:\Course\imsmanifest.xml" gives "C:\Course". The file name is
                             ' passed separately.
-                            Dim TargetFolder As String = SaveIMSManifestDialog.FileName.ToString
+                            Dim TargetFolder As String = SaveIMSManifestDialog.FileName
                             If TargetFolder.IndexOfAny("\/".ToCharArray) <> -1 Then
                                 TargetFolder = TargetFolder.Substring(0, TargetFolder.LastIndexOfAny("\/".ToCharArray))
                             End If
@@ -300,7 +300,7 @@ Partial Public Class IMSManifestGenerator
                             If CreateTextFilename_A_AtFullServerFilePath_B_WithContents_C("imsmanifest.xml", TargetFolder, GetSanitisedNewLineTextStringFromTextString(Me.IMSManifestCompleteFileStringTextBox.Text)) = True Then
                                 ' A True result from the write is not taken as success on its own.
                                 ' The file must also be found at the chosen path afterwards.
-                                If DoesFileExistAtFullServerFilePath(SaveIMSManifestDialog.FileName.ToString) = True Then
+                                If DoesFileExistAtFullServerFilePath(SaveIMSManifestDialog.FileName) = True Then
                                     FileSaveOK = True
 
                                     Dim SavedString As String = "IMS Manifest file saved successfully."
@@ -330,17 +330,17 @@ Partial Public Class IMSManifestGenerator
                         Else
                             ' Overwriting is delete-then-write. If the write below fails, the
                             ' previous file at this path has already been removed.
-                            If DeleteFileAtFullServerFilePath(SaveIMSManifestDialog.FileName.ToString) = True Then
+                            If DeleteFileAtFullServerFilePath(SaveIMSManifestDialog.FileName) = True Then
                                 ' The file must be gone before writing. A delete that returns True
                                 ' but leaves the file ends in the "Unable to overwrite" message.
-                                If DoesFileExistAtFullServerFilePath(SaveIMSManifestDialog.FileName.ToString) <> True Then
-                                    Dim TargetFolder As String = SaveIMSManifestDialog.FileName.ToString
+                                If DoesFileExistAtFullServerFilePath(SaveIMSManifestDialog.FileName) <> True Then
+                                    Dim TargetFolder As String = SaveIMSManifestDialog.FileName
                                     If TargetFolder.IndexOfAny("\/".ToCharArray) <> -1 Then
                                         TargetFolder = TargetFolder.Substring(0, TargetFolder.LastIndexOfAny("\/".ToCharArray))
                                     End If
 
                                     If CreateTextFilename_A_AtFullServerFilePath_B_WithContents_C("imsmanifest.xml", TargetFolder, GetSanitisedNewLineTextStringFromTextString(Me.IMSManifestCompleteFileStringTextBox.Text)) = True Then
-                                        If DoesFileExistAtFullServerFilePath(SaveIMSManifestDialog.FileName.ToString) = True Then
+                                        If DoesFileExistAtFullServerFilePath(SaveIMSManifestDialog.FileName) = True Then
                                             FileSaveOK = True
 
                                             Dim SavedString As String = "IMS Manifest file saved successfully."
@@ -384,7 +384,7 @@ Partial Public Class IMSManifestGenerator
                                 MessageBox.Show(ProblemSavingString, "Problem Saving!", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                             End If
                         End If
-                    ElseIf GetFileExtensionFromFilename(GetEndFilenameFromCompleteFilePath(SaveIMSManifestDialog.FileName.ToString).ToLower).ToLower = ".xml" Then
+                    ElseIf GetFileExtensionFromFilename(GetEndFilenameFromCompleteFilePath(SaveIMSManifestDialog.FileName).ToLower).ToLower = ".xml" Then
                         'Wrong Filename
                         FileSaveOK = False
 
@@ -413,7 +413,7 @@ Partial Public Class IMSManifestGenerator
 
                     MessageBox.Show(BadFilenameString, "Invalid Filename!", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 End If
-            ElseIf IsUNCPathValid(SaveIMSManifestDialog.FileName.ToString) = True Then
+            ElseIf IsUNCPathValid(SaveIMSManifestDialog.FileName) = True Then
                 'UNCPath
                 FileSaveOK = False
 
@@ -475,9 +475,9 @@ Partial Public Class IMSManifestGenerator
                     If SaveSeminarAuthorMFODialog.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
 
                         ' Convert UNC Network Path To Drive Location if found
-                        If IsFilePathValid(SaveSeminarAuthorMFODialog.FileName.ToString) = False Then
-                            If IsUNCPathValid(SaveSeminarAuthorMFODialog.FileName.ToString) = True Then
-                                Dim ServerFilePath As String = GetFullServerFilePathForUNCPath(SaveSeminarAuthorMFODialog.FileName.ToString)
+                        If IsFilePathValid(SaveSeminarAuthorMFODialog.FileName) = False Then
+                            If IsUNCPathValid(SaveSeminarAuthorMFODialog.FileName) = True Then
+                                Dim ServerFilePath As String = GetFullServerFilePathForUNCPath(SaveSeminarAuthorMFODialog.FileName)
                                 If ServerFilePath <> Nothing Then
                                     If ServerFilePath <> "" Then
                                         If IsFilePathValid(ServerFilePath) = True Then
@@ -489,21 +489,21 @@ Partial Public Class IMSManifestGenerator
                         End If
 
                         ' Check file path is valid
-                        If IsFilePathValid(SaveSeminarAuthorMFODialog.FileName.ToString) = True Then
+                        If IsFilePathValid(SaveSeminarAuthorMFODialog.FileName) = True Then
 
                             ' Check filename is valid
-                            If IsFilenameValid(GetEndFilenameFromCompleteFilePath(SaveSeminarAuthorMFODialog.FileName.ToString).ToLower) = True Then
+                            If IsFilenameValid(GetEndFilenameFromCompleteFilePath(SaveSeminarAuthorMFODialog.FileName).ToLower) = True Then
 
                                 ' Check filename is correct
-                                If GetFileExtensionFromFilename(GetEndFilenameFromCompleteFilePath(SaveSeminarAuthorMFODialog.FileName.ToString).ToLower).ToString.ToLower = ".mfo" Then
+                                If GetFileExtensionFromFilename(GetEndFilenameFromCompleteFilePath(SaveSeminarAuthorMFODialog.FileName).ToLower).ToLower = ".mfo" Then
                                     'Check filename matches ModuleID (looks for [Module]ModuleID=<MODULEID>)
-                                    If GetEndFilenameFromCompleteFilePath(SaveSeminarAuthorMFODialog.FileName.ToString) = GetKey_A_FromSection_B_FromINIFileString_C("ModuleID", "Module", SeminarAuthorMFOCompleteFileStringTextBox.Text) & ".mfo" Then
+                                    If GetEndFilenameFromCompleteFilePath(SaveSeminarAuthorMFODialog.FileName) = GetKey_A_FromSection_B_FromINIFileString_C("ModuleID", "Module", SeminarAuthorMFOCompleteFileStringTextBox.Text) & ".mfo" Then
 
                                         ' Don't over write - Safeguard
-                                        If DoesFileExistAtFullServerFilePath(SaveSeminarAuthorMFODialog.FileName.ToString) <> True Then
+                                        If DoesFileExistAtFullServerFilePath(SaveSeminarAuthorMFODialog.FileName) <> True Then
                                             ' The folder is everything before the last backslash or slash,
                                             ' as for the manifest save.
-                                            Dim TargetFolder As String = SaveSeminarAuthorMFODialog.FileName.ToString
+                                            Dim TargetFolder As String = SaveSeminarAuthorMFODialog.FileName
                                             If TargetFolder.IndexOfAny("\/".ToCharArray) <> -1 Then
                                                 TargetFolder = TargetFolder.Substring(0, TargetFolder.LastIndexOfAny("\/".ToCharArray))
                                             End If
@@ -514,7 +514,7 @@ Partial Public Class IMSManifestGenerator
                                             If CreateTextFilename_A_AtFullServerFilePath_B_WithContents_C(GetKey_A_FromSection_B_FromINIFileString_C("ModuleID", "Module", SeminarAuthorMFOCompleteFileStringTextBox.Text) & ".mfo", TargetFolder, GetSanitisedNewLineTextStringFromTextString(Me.SeminarAuthorMFOCompleteFileStringTextBox.Text)) = True Then
                                                 ' The write must be confirmed by finding the file
                                                 ' afterwards, not by its return value alone.
-                                                If DoesFileExistAtFullServerFilePath(SaveSeminarAuthorMFODialog.FileName.ToString) = True Then
+                                                If DoesFileExistAtFullServerFilePath(SaveSeminarAuthorMFODialog.FileName) = True Then
                                                     FileSaveOK = True
 
                                                     Dim SavedString As String = "MFO File saved successfully."
@@ -544,18 +544,18 @@ Partial Public Class IMSManifestGenerator
                                             ' Overwriting is delete-then-write. If the write below
                                             ' fails, the previous file at this path has already
                                             ' been removed.
-                                            If DeleteFileAtFullServerFilePath(SaveSeminarAuthorMFODialog.FileName.ToString) = True Then
+                                            If DeleteFileAtFullServerFilePath(SaveSeminarAuthorMFODialog.FileName) = True Then
                                                 ' The delete must be confirmed before writing. A
                                                 ' file that is still present ends in the "Unable to
                                                 ' overwrite" message.
-                                                If DoesFileExistAtFullServerFilePath(SaveSeminarAuthorMFODialog.FileName.ToString) <> True Then
-                                                    Dim TargetFolder As String = SaveSeminarAuthorMFODialog.FileName.ToString
+                                                If DoesFileExistAtFullServerFilePath(SaveSeminarAuthorMFODialog.FileName) <> True Then
+                                                    Dim TargetFolder As String = SaveSeminarAuthorMFODialog.FileName
                                                     If TargetFolder.IndexOfAny("\/".ToCharArray) <> -1 Then
                                                         TargetFolder = TargetFolder.Substring(0, TargetFolder.LastIndexOfAny("\/".ToCharArray))
                                                     End If
 
                                                     If CreateTextFilename_A_AtFullServerFilePath_B_WithContents_C(GetKey_A_FromSection_B_FromINIFileString_C("ModuleID", "Module", SeminarAuthorMFOCompleteFileStringTextBox.Text) & ".mfo", TargetFolder, GetSanitisedNewLineTextStringFromTextString(Me.SeminarAuthorMFOCompleteFileStringTextBox.Text)) = True Then
-                                                        If DoesFileExistAtFullServerFilePath(SaveSeminarAuthorMFODialog.FileName.ToString) = True Then
+                                                        If DoesFileExistAtFullServerFilePath(SaveSeminarAuthorMFODialog.FileName) = True Then
                                                             FileSaveOK = True
 
                                                             Dim SavedString As String = "MFO File saved successfully."
@@ -631,7 +631,7 @@ Partial Public Class IMSManifestGenerator
 
                                 MessageBox.Show(BadFilenameString, "Invalid Filename!", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                             End If
-                        ElseIf IsUNCPathValid(SaveSeminarAuthorMFODialog.FileName.ToString) = True Then
+                        ElseIf IsUNCPathValid(SaveSeminarAuthorMFODialog.FileName) = True Then
                             'UNCPath
                             FileSaveOK = False
 

@@ -106,7 +106,7 @@ Partial Public Class IMSManifestGenerator
                                         ' Only the item text assessment, in any letter case, reads
                                         ' the passmark. Every other module type passes -1 as the
                                         ' mastery score.
-                                        If IMSManifestModuleTypeComboBox.GetItemText(IMSManifestModuleTypeComboBox.SelectedItem).ToString().ToLower() = "assessment" Then
+                                        If IMSManifestModuleTypeComboBox.GetItemText(IMSManifestModuleTypeComboBox.SelectedItem).ToLower() = "assessment" Then
                                             ' Only this assessment branch sits inside a Try.
                                             ' Exceptions on the other branch, such as
                                             ' Integer.Parse on the width or height, are not caught
@@ -126,14 +126,14 @@ Partial Public Class IMSManifestGenerator
                                                 ' RichTextBox text uses lone LF line breaks, so LF
                                                 ' is widened to CRLF for the description and launch
                                                 ' data. An empty field passes an empty string.
-                                                IMSManifestCompleteFileStringTextBox.Text = GetCompleteSCORM12ManifestFileStringForSCOTitle_A_AndDescription_B_AndMasteryScore_C_AndLaunchPage_D_AndLaunchData_E_AndCustomModuleID_F(IMSManifestTitleTextBox.Text, IIf(IMSManifestDescriptionRichTextBox.Text <> "", Replace(IMSManifestDescriptionRichTextBox.Text, vbLf, vbCrLf), ""), Integer.Parse(IMSManifestPassmarkComboBox.GetItemText(IMSManifestPassmarkComboBox.SelectedItem).ToString()), IMSManifestLaunchPageTextBox.Text, IIf(IMSManifestLaunchDataRichTextBox.Text <> "", Replace(IMSManifestLaunchDataRichTextBox.Text, vbLf, vbCrLf), ""), IMSManifestCustomIDTextBox.Text)
+                                                IMSManifestCompleteFileStringTextBox.Text = GetCompleteSCORM12ManifestFileStringForSCOTitle_A_AndDescription_B_AndMasteryScore_C_AndLaunchPage_D_AndLaunchData_E_AndCustomModuleID_F(IMSManifestTitleTextBox.Text, IIf(IMSManifestDescriptionRichTextBox.Text <> "", Replace(IMSManifestDescriptionRichTextBox.Text, vbLf, vbCrLf), ""), Integer.Parse(IMSManifestPassmarkComboBox.GetItemText(IMSManifestPassmarkComboBox.SelectedItem)), IMSManifestLaunchPageTextBox.Text, IIf(IMSManifestLaunchDataRichTextBox.Text <> "", Replace(IMSManifestLaunchDataRichTextBox.Text, vbLf, vbCrLf), ""), IMSManifestCustomIDTextBox.Text)
                                                 SeminarAuthorMFOCompleteFileStringTextBox.Enabled = True
                                                 SeminarAuthorMFOCompleteFileStringTextBox.Visible = True
                                                 ' Width and height are parsed as integers here, so
                                                 ' only text that Integer.Parse accepts reaches the
                                                 ' Width and Height elements of the extension block
                                                 ' later on this path.
-                                                SeminarAuthorMFOCompleteFileStringTextBox.Text = GetCompleteSeminarAuthorMFOFileStringForSCOTitle_A_AndMasteryScore_B_AndModuleWidth_C_AndModuleHeight_D_AndCustomModuleID_E(IMSManifestTitleTextBox.Text, Integer.Parse(IMSManifestPassmarkComboBox.GetItemText(IMSManifestPassmarkComboBox.SelectedItem).ToString()), Integer.Parse(IMSManifestModuleWidthComboBox.GetItemText(IMSManifestModuleWidthComboBox.SelectedItem).ToString()), Integer.Parse(IMSManifestModuleHeightComboBox.GetItemText(IMSManifestModuleHeightComboBox.SelectedItem).ToString()), IMSManifestCustomIDTextBox.Text)
+                                                SeminarAuthorMFOCompleteFileStringTextBox.Text = GetCompleteSeminarAuthorMFOFileStringForSCOTitle_A_AndMasteryScore_B_AndModuleWidth_C_AndModuleHeight_D_AndCustomModuleID_E(IMSManifestTitleTextBox.Text, Integer.Parse(IMSManifestPassmarkComboBox.GetItemText(IMSManifestPassmarkComboBox.SelectedItem)), Integer.Parse(IMSManifestModuleWidthComboBox.GetItemText(IMSManifestModuleWidthComboBox.SelectedItem)), Integer.Parse(IMSManifestModuleHeightComboBox.GetItemText(IMSManifestModuleHeightComboBox.SelectedItem)), IMSManifestCustomIDTextBox.Text)
 
                                                 ' Runs after both the manifest and MFO texts are
                                                 ' filled and before anything reads the ModuleID key
@@ -152,7 +152,7 @@ Partial Public Class IMSManifestGenerator
                                                     ' carries whatever ID the MFO text holds, even when
                                                     ' the custom ID box is empty. The MFO must therefore
                                                     ' be built, and the ID check run, before this call.
-                                                    IMSManifestCompleteFileStringTextBox.Text = GetCompleteSCORM2004ManifestFileStringForSCOTitle_A_AndDescription_B_AndMasteryScore_C_AndLaunchPage_D_AndLaunchData_E_AndCustomModuleID_F(IMSManifestTitleTextBox.Text, IIf(IMSManifestDescriptionRichTextBox.Text <> "", Replace(IMSManifestDescriptionRichTextBox.Text, vbLf, vbCrLf), ""), Integer.Parse(IMSManifestPassmarkComboBox.GetItemText(IMSManifestPassmarkComboBox.SelectedItem).ToString()), IMSManifestLaunchPageTextBox.Text, IIf(IMSManifestLaunchDataRichTextBox.Text <> "", Replace(IMSManifestLaunchDataRichTextBox.Text, vbLf, vbCrLf), ""), GetKey_A_FromSection_B_FromINIFileString_C("ModuleID", "Module", SeminarAuthorMFOCompleteFileStringTextBox.Text))
+                                                    IMSManifestCompleteFileStringTextBox.Text = GetCompleteSCORM2004ManifestFileStringForSCOTitle_A_AndDescription_B_AndMasteryScore_C_AndLaunchPage_D_AndLaunchData_E_AndCustomModuleID_F(IMSManifestTitleTextBox.Text, IIf(IMSManifestDescriptionRichTextBox.Text <> "", Replace(IMSManifestDescriptionRichTextBox.Text, vbLf, vbCrLf), ""), Integer.Parse(IMSManifestPassmarkComboBox.GetItemText(IMSManifestPassmarkComboBox.SelectedItem)), IMSManifestLaunchPageTextBox.Text, IIf(IMSManifestLaunchDataRichTextBox.Text <> "", Replace(IMSManifestLaunchDataRichTextBox.Text, vbLf, vbCrLf), ""), GetKey_A_FromSection_B_FromINIFileString_C("ModuleID", "Module", SeminarAuthorMFOCompleteFileStringTextBox.Text))
                                                 End If
 
 
@@ -263,8 +263,8 @@ Partial Public Class IMSManifestGenerator
                                                     SCORMExtensionsOutput = SCORMExtensionsOutput & ControlChars.NewLine & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & "<c2lcp:Launch>"
                                                     ' The width and height text is inserted as selected,
                                                     ' without parsing or escaping here.
-                                                    SCORMExtensionsOutput = SCORMExtensionsOutput & ControlChars.NewLine & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & "<c2lcp:Width>" & IMSManifestModuleWidthComboBox.GetItemText(IMSManifestModuleWidthComboBox.SelectedItem).ToString() & "</c2lcp:Width>"
-                                                    SCORMExtensionsOutput = SCORMExtensionsOutput & ControlChars.NewLine & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & "<c2lcp:Height>" & IMSManifestModuleHeightComboBox.GetItemText(IMSManifestModuleHeightComboBox.SelectedItem).ToString() & "</c2lcp:Height>"
+                                                    SCORMExtensionsOutput = SCORMExtensionsOutput & ControlChars.NewLine & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & "<c2lcp:Width>" & IMSManifestModuleWidthComboBox.GetItemText(IMSManifestModuleWidthComboBox.SelectedItem) & "</c2lcp:Width>"
+                                                    SCORMExtensionsOutput = SCORMExtensionsOutput & ControlChars.NewLine & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & "<c2lcp:Height>" & IMSManifestModuleHeightComboBox.GetItemText(IMSManifestModuleHeightComboBox.SelectedItem) & "</c2lcp:Height>"
                                                     SCORMExtensionsOutput = SCORMExtensionsOutput & ControlChars.NewLine & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & "<c2lcp:AllowResize>no</c2lcp:AllowResize>"
                                                     SCORMExtensionsOutput = SCORMExtensionsOutput & ControlChars.NewLine & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & "</c2lcp:Launch>"
                                                     SCORMExtensionsOutput = SCORMExtensionsOutput & ControlChars.NewLine & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & "</c2lcp:PackageProperties>"
@@ -293,7 +293,7 @@ Partial Public Class IMSManifestGenerator
                                                             ' after trimming makes Substring throw, and the
                                                             ' Catch below turns that into the generic failure
                                                             ' message.
-                                                            If CurrentManifestFileContentArray(1).ToString().ToLower().Trim().Substring(0, 31) = "<manifest identifier=""manifest-" Then
+                                                            If CurrentManifestFileContentArray(1).ToLower().Trim().Substring(0, 31) = "<manifest identifier=""manifest-" Then
                                                                 ' Declares the c2lcp namespace just before the
                                                                 ' xsi:schemaLocation attribute, so the prefix used
                                                                 ' by the extension block is declared on the root
@@ -308,7 +308,7 @@ Partial Public Class IMSManifestGenerator
                                                                 CurrentManifestFileContentArray(1) = Replace(CurrentManifestFileContentArray(1), "http://www.adlnet.org/xsd/adlcp_rootv1p2 adlcp_rootv1p2.xsd"">", "http://www.adlnet.org/xsd/adlcp_rootv1p2 adlcp_rootv1p2.xsd http://www.sumtotalsystems.com/xsd/c2l_cp_rootv1p1 c2l_cp_rootv1p1.xsd"">")
 
                                                                 'Add the SCORM Extensions right before the ending </resources> tag:
-                                                                If CurrentManifestFileContentArray(CurrentManifestFileContentArray.Length - 2).ToString().ToLower().Trim() = "</resources>" Then
+                                                                If CurrentManifestFileContentArray(CurrentManifestFileContentArray.Length - 2).ToLower().Trim() = "</resources>" Then
                                                                     ' Reached only when the second-to-last element trims
                                                                     ' to </resources>, so exactly one line must follow
                                                                     ' it. A line break after the final line adds one
@@ -411,7 +411,7 @@ Partial Public Class IMSManifestGenerator
                                             IMSManifestCompleteFileStringTextBox.Text = GetCompleteSCORM12ManifestFileStringForSCOTitle_A_AndDescription_B_AndMasteryScore_C_AndLaunchPage_D_AndLaunchData_E_AndCustomModuleID_F(IMSManifestTitleTextBox.Text, IIf(IMSManifestDescriptionRichTextBox.Text <> "", Replace(IMSManifestDescriptionRichTextBox.Text, vbLf, vbCrLf), ""), -1, IMSManifestLaunchPageTextBox.Text, IIf(IMSManifestLaunchDataRichTextBox.Text <> "", Replace(IMSManifestLaunchDataRichTextBox.Text, vbLf, vbCrLf), ""), IMSManifestCustomIDTextBox.Text)
                                             SeminarAuthorMFOCompleteFileStringTextBox.Enabled = True
                                             SeminarAuthorMFOCompleteFileStringTextBox.Visible = True
-                                            SeminarAuthorMFOCompleteFileStringTextBox.Text = GetCompleteSeminarAuthorMFOFileStringForSCOTitle_A_AndMasteryScore_B_AndModuleWidth_C_AndModuleHeight_D_AndCustomModuleID_E(IMSManifestTitleTextBox.Text, -1, Integer.Parse(IMSManifestModuleWidthComboBox.GetItemText(IMSManifestModuleWidthComboBox.SelectedItem).ToString()), Integer.Parse(IMSManifestModuleHeightComboBox.GetItemText(IMSManifestModuleHeightComboBox.SelectedItem).ToString()), IMSManifestCustomIDTextBox.Text)
+                                            SeminarAuthorMFOCompleteFileStringTextBox.Text = GetCompleteSeminarAuthorMFOFileStringForSCOTitle_A_AndMasteryScore_B_AndModuleWidth_C_AndModuleHeight_D_AndCustomModuleID_E(IMSManifestTitleTextBox.Text, -1, Integer.Parse(IMSManifestModuleWidthComboBox.GetItemText(IMSManifestModuleWidthComboBox.SelectedItem)), Integer.Parse(IMSManifestModuleHeightComboBox.GetItemText(IMSManifestModuleHeightComboBox.SelectedItem)), IMSManifestCustomIDTextBox.Text)
 
                                             ' Same ordering rule as the assessment path: it runs
                                             ' before the ModuleID key is read back from the MFO
@@ -508,8 +508,8 @@ Partial Public Class IMSManifestGenerator
                                                 SCORMExtensionsOutput = SCORMExtensionsOutput & ControlChars.NewLine & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & "<c2lcp:ShowNavBar>no</c2lcp:ShowNavBar>"
                                                 SCORMExtensionsOutput = SCORMExtensionsOutput & ControlChars.NewLine & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & "</c2lcp:CourseDisplay>"
                                                 SCORMExtensionsOutput = SCORMExtensionsOutput & ControlChars.NewLine & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & "<c2lcp:Launch>"
-                                                SCORMExtensionsOutput = SCORMExtensionsOutput & ControlChars.NewLine & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & "<c2lcp:Width>" & IMSManifestModuleWidthComboBox.GetItemText(IMSManifestModuleWidthComboBox.SelectedItem).ToString() & "</c2lcp:Width>"
-                                                SCORMExtensionsOutput = SCORMExtensionsOutput & ControlChars.NewLine & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & "<c2lcp:Height>" & IMSManifestModuleHeightComboBox.GetItemText(IMSManifestModuleHeightComboBox.SelectedItem).ToString() & "</c2lcp:Height>"
+                                                SCORMExtensionsOutput = SCORMExtensionsOutput & ControlChars.NewLine & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & "<c2lcp:Width>" & IMSManifestModuleWidthComboBox.GetItemText(IMSManifestModuleWidthComboBox.SelectedItem) & "</c2lcp:Width>"
+                                                SCORMExtensionsOutput = SCORMExtensionsOutput & ControlChars.NewLine & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & "<c2lcp:Height>" & IMSManifestModuleHeightComboBox.GetItemText(IMSManifestModuleHeightComboBox.SelectedItem) & "</c2lcp:Height>"
                                                 SCORMExtensionsOutput = SCORMExtensionsOutput & ControlChars.NewLine & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & "<c2lcp:AllowResize>no</c2lcp:AllowResize>"
                                                 SCORMExtensionsOutput = SCORMExtensionsOutput & ControlChars.NewLine & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & "</c2lcp:Launch>"
                                                 SCORMExtensionsOutput = SCORMExtensionsOutput & ControlChars.NewLine & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & ControlChars.Tab & "</c2lcp:PackageProperties>"
@@ -527,12 +527,12 @@ Partial Public Class IMSManifestGenerator
                                                         ' This path has no Try, so a trimmed second line
                                                         ' under 31 characters makes Substring throw out of
                                                         ' this handler instead of showing a message.
-                                                        If CurrentManifestFileContentArray(1).ToString().ToLower().Trim().Substring(0, 31) = "<manifest identifier=""manifest-" Then
+                                                        If CurrentManifestFileContentArray(1).ToLower().Trim().Substring(0, 31) = "<manifest identifier=""manifest-" Then
                                                             CurrentManifestFileContentArray(1) = Replace(CurrentManifestFileContentArray(1), """ xsi:schemaLocation=""", """ xmlns:c2lcp=""http://www.sumtotalsystems.com/xsd/c2l_cp_rootv1p1"" xsi:schemaLocation=""")
                                                             CurrentManifestFileContentArray(1) = Replace(CurrentManifestFileContentArray(1), "http://www.adlnet.org/xsd/adlcp_rootv1p2 adlcp_rootv1p2.xsd"">", "http://www.adlnet.org/xsd/adlcp_rootv1p2 adlcp_rootv1p2.xsd http://www.sumtotalsystems.com/xsd/c2l_cp_rootv1p1 c2l_cp_rootv1p1.xsd"">")
 
                                                             'Add the SCORM Extensions right before the ending </resources> tag:
-                                                            If CurrentManifestFileContentArray(CurrentManifestFileContentArray.Length - 2).ToString().ToLower().Trim() = "</resources>" Then
+                                                            If CurrentManifestFileContentArray(CurrentManifestFileContentArray.Length - 2).ToLower().Trim() = "</resources>" Then
                                                                 ' Same second-to-last rule: exactly one line must
                                                                 ' follow </resources>.
                                                                 CurrentManifestFileContentArray(CurrentManifestFileContentArray.Length - 2) = ControlChars.Tab & "</resources>" & SCORMExtensionsOutput

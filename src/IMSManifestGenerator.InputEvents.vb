@@ -75,7 +75,7 @@ Partial Public Class IMSManifestGenerator
 
     Private Sub IMSManifestModuleTypeComboBox_SelectedIndexChange(ByVal Sender As Object, ByVal e As System.EventArgs) Handles IMSManifestModuleTypeComboBox.SelectedIndexChanged
         ' The match ignores case, so any casing of "assessment" shows the pass mark controls.
-        If (IMSManifestModuleTypeComboBox.GetItemText(IMSManifestModuleTypeComboBox.SelectedItem).ToString.ToLower = "assessment") Then
+        If (IMSManifestModuleTypeComboBox.GetItemText(IMSManifestModuleTypeComboBox.SelectedItem).ToLower = "assessment") Then
             IMSManifestPassmarkLabel.Enabled = True
             IMSManifestPassmarkLabel.Visible = True
             IMSManifestPassmarkComboBox.Enabled = True

@@ -105,10 +105,10 @@ Partial Public Class IMSManifestGenerator
                     ' Application.ProductVersion comes from the running assembly. It goes through
                     ' the same emptiness and validity checks as the remote value before the two
                     ' are compared.
-                    If Application.ProductVersion.ToString <> Nothing Then
-                        If Application.ProductVersion.ToString <> "" Then
-                            If GlobalLibraryDLL.IsAssemblyVersionValid(Application.ProductVersion.ToString) Then
-                                If remoteVersion.Trim <> Application.ProductVersion.ToString.Trim Then
+                    If Application.ProductVersion <> Nothing Then
+                        If Application.ProductVersion <> "" Then
+                            If GlobalLibraryDLL.IsAssemblyVersionValid(Application.ProductVersion) Then
+                                If remoteVersion.Trim <> Application.ProductVersion.Trim Then
                                     Dim updateAvailableMessageBoxVariable As DialogResult
                                     ' Yes opens the author's site in the default browser; No ends
                                     ' the check with nothing else shown.
@@ -186,7 +186,7 @@ Partial Public Class IMSManifestGenerator
                         "(C) " + Now.Year.ToString + " www.manifest-author.example" & _
                         ControlChars.NewLine & _
                         ControlChars.NewLine & _
-                        "Version: " + Application.ProductVersion.ToString, "IMS Manifest Generator", MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
+                        "Version: " + Application.ProductVersion, "IMS Manifest Generator", MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
     End Sub
     ''' <summary>
     ''' Saving is done in DoIMSManifestSave. This item is switched on only by the TextChanged

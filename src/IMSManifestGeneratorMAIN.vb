@@ -85,7 +85,7 @@ Partial Public Class IMSManifestGenerator
                                                                         'Make sure the file we're currently on isn't the IMS Manifest File, if it is skip this file
                                                                         If (GlobalLibraryDLL.GetEndFilenameFromCompleteFilePath(CType(TheFullServerFilePathArrayList.Item(TheLoopPosition), String)).ToLower <> "imsmanifest.xml") Then
                                                                             'Remove all thee parts of the string that represent the path, just leave the file name!!!
-                                                                            TheFullServerFilePathArrayList.Item(TheLoopPosition) = CType(Replace(CType(TheFullServerFilePathArrayList.Item(TheLoopPosition), String), ReceivedFullServerFilePath & "\", ""), String) : TheFullServerFilePathArrayList.Item(TheLoopPosition) = CType(Replace(CType(TheFullServerFilePathArrayList.Item(TheLoopPosition), String), "\", "/"), String)
+                                                                            TheFullServerFilePathArrayList.Item(TheLoopPosition) = Replace(CType(TheFullServerFilePathArrayList.Item(TheLoopPosition), String), ReceivedFullServerFilePath & "\", "") : TheFullServerFilePathArrayList.Item(TheLoopPosition) = Replace(CType(TheFullServerFilePathArrayList.Item(TheLoopPosition), String), "\", "/")
 
                                                                             'Now make sure the Array List Item you are currently working is not Nothing or ""
                                                                             If (TheFullServerFilePathArrayList.Item(TheLoopPosition) <> Nothing) Then
@@ -131,7 +131,7 @@ Partial Public Class IMSManifestGenerator
                                                             ' after </metadata>.
                                                             If (TheXMLFileGeneratedAsAStringSplitIntoArrayElements.Length > 6) Then
                                                                 'Now if the IMS Manifest File Content is valid, check & make sure the constant to be replaces is where it should be!
-                                                                If (TheXMLFileGeneratedAsAStringSplitIntoArrayElements(TheXMLFileGeneratedAsAStringSplitIntoArrayElements.Length - 4).ToString.ToLower.Trim = "</metadata>") Then
+                                                                If (TheXMLFileGeneratedAsAStringSplitIntoArrayElements(TheXMLFileGeneratedAsAStringSplitIntoArrayElements.Length - 4).ToLower.Trim = "</metadata>") Then
                                                                     'Now that you've verified the content is in the right place, replace it with the content (MFO Description Info & Fat Manifest File Path List)
                                                                     TheXMLFileGeneratedAsAStringSplitIntoArrayElements(TheXMLFileGeneratedAsAStringSplitIntoArrayElements.Length - 4) = vbTab & vbTab & vbTab & "</metadata>" & TheFatManifestXMLStringToAppend
 
@@ -216,16 +216,16 @@ Partial Public Class IMSManifestGenerator
     Private Sub IMSManifestFatManifestCheckBox_CheckedChanged(ByVal Sender As System.Object, ByVal e As System.EventArgs) Handles IMSManifestFatManifestCheckBox.CheckedChanged
         'Make sure you clear the contents of the IMS Manifest Full Server File Path Text Box in case it has information in it & then enable or disable, the Full Server File Path Text Box, the Full Server File Path Browse Button, & the Full Server File Path Folder Or File Seek Feedback Label
         IMSManifestFatManifestSCOFolderFilePathTextBox.Text = ""
-        IMSManifestFatManifestSCOFolderFilePathTextBox.Enabled = CType(IMSManifestFatManifestCheckBox.Checked, Boolean)
-        IMSManifestFatManifestSCOFolderFilePathTextBox.Visible = CType(IMSManifestFatManifestCheckBox.Checked, Boolean)
-        IMSManifestFatManifestBrowseButton.Enabled = CType(IMSManifestFatManifestCheckBox.Checked, Boolean)
-        IMSManifestFatManifestBrowseButton.Visible = CType(IMSManifestFatManifestCheckBox.Checked, Boolean)
+        IMSManifestFatManifestSCOFolderFilePathTextBox.Enabled = IMSManifestFatManifestCheckBox.Checked
+        IMSManifestFatManifestSCOFolderFilePathTextBox.Visible = IMSManifestFatManifestCheckBox.Checked
+        IMSManifestFatManifestBrowseButton.Enabled = IMSManifestFatManifestCheckBox.Checked
+        IMSManifestFatManifestBrowseButton.Visible = IMSManifestFatManifestCheckBox.Checked
         IMSManifestFatManifestSCOFolderFilePathFeedbackLabel.ForeColor = System.Drawing.Color.FromArgb(255, 0, 0)
         ' The feedback label is put back to red with this character on every toggle, whichever way
         ' the box went.
-        IMSManifestFatManifestSCOFolderFilePathFeedbackLabel.Text = CType(Chr(251), String)
-        IMSManifestFatManifestSCOFolderFilePathFeedbackLabel.Enabled = CType(IMSManifestFatManifestCheckBox.Checked, Boolean)
-        IMSManifestFatManifestSCOFolderFilePathFeedbackLabel.Visible = CType(IMSManifestFatManifestCheckBox.Checked, Boolean)
+        IMSManifestFatManifestSCOFolderFilePathFeedbackLabel.Text = Chr(251)
+        IMSManifestFatManifestSCOFolderFilePathFeedbackLabel.Enabled = IMSManifestFatManifestCheckBox.Checked
+        IMSManifestFatManifestSCOFolderFilePathFeedbackLabel.Visible = IMSManifestFatManifestCheckBox.Checked
 
         'Now Disable the IMS Manifest Tabs, IMS Manifest String & SeminarAuthor Full Server File Path Text Box!
         IMSManifestGeneratorTabControlObject.Enabled = False : IMSManifestGeneratorTabControlObject.Visible = False
@@ -306,13 +306,13 @@ Partial Public Class IMSManifestGenerator
         'Now create a datatype to capture what the user does when he is navigating though the Directories
         If (TheBrowseFolderForSCOFilesFolderBrowserDialogForm.ShowDialog() = DialogResult.OK) Then
             'Make sure the unknown path is not a UNC Path, if it isn't convert it to Full Server File Path, & if it is do not convert it!!!
-            If (GlobalLibraryDLL.IsFilePathValid(TheBrowseFolderForSCOFilesFolderBrowserDialogForm.SelectedPath.ToString()) = True) Then
+            If (GlobalLibraryDLL.IsFilePathValid(TheBrowseFolderForSCOFilesFolderBrowserDialogForm.SelectedPath) = True) Then
                 'Now make sure the Full Server File Path is valid before you try to do anything with it!!!
-                If (GlobalLibraryDLL.IsFilePathValid(TheBrowseFolderForSCOFilesFolderBrowserDialogForm.SelectedPath.ToString()) = True) Then
+                If (GlobalLibraryDLL.IsFilePathValid(TheBrowseFolderForSCOFilesFolderBrowserDialogForm.SelectedPath) = True) Then
                     'Now with the Full Server File Path Valid, make sure it actually exists!!!
-                    If (GlobalLibraryDLL.DoesDirectoryExistAtFullServerFilePath(TheBrowseFolderForSCOFilesFolderBrowserDialogForm.SelectedPath.ToString()) = True) Then
+                    If (GlobalLibraryDLL.DoesDirectoryExistAtFullServerFilePath(TheBrowseFolderForSCOFilesFolderBrowserDialogForm.SelectedPath) = True) Then
                         'Now populate the Fat Manifest Full Server File Path TextBox with the Full Server File Path from the Folder to Seek Browse Dialog since its valid & exists!!!
-                        IMSManifestFatManifestSCOFolderFilePathTextBox.Text = CType(TheBrowseFolderForSCOFilesFolderBrowserDialogForm.SelectedPath.ToString(), String)
+                        IMSManifestFatManifestSCOFolderFilePathTextBox.Text = TheBrowseFolderForSCOFilesFolderBrowserDialogForm.SelectedPath
                     Else
                         MessageBox.Show("Unable to find the SCO Folder." & Chr(13) & Chr(10) & Chr(13) & Chr(10) & "Please check the file path & try again.", "Error Reading SCO Folder!", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                     End If
@@ -321,30 +321,30 @@ Partial Public Class IMSManifestGenerator
                 End If
             Else
                 'Now make sure the File Path Seek TextBox contains a Valid UNC Path!!!
-                If (GlobalLibraryDLL.IsUNCPathValid(TheBrowseFolderForSCOFilesFolderBrowserDialogForm.SelectedPath.ToString())) Then
+                If (GlobalLibraryDLL.IsUNCPathValid(TheBrowseFolderForSCOFilesFolderBrowserDialogForm.SelectedPath)) Then
                     'Now with the UNC Path Valid, attempt to convert it to a Full Server File Path for the User
-                    Dim FullServerFilePathConvertedFromUsersUserNameComputerNameDomainControllerNameUNCConverter As String : FullServerFilePathConvertedFromUsersUserNameComputerNameDomainControllerNameUNCConverter = GlobalLibraryDLL.GetFullServerFilePathForUNCPath(TheBrowseFolderForSCOFilesFolderBrowserDialogForm.SelectedPath.ToString())
+                    Dim FullServerFilePathConvertedFromUsersUserNameComputerNameDomainControllerNameUNCConverter As String : FullServerFilePathConvertedFromUsersUserNameComputerNameDomainControllerNameUNCConverter = GlobalLibraryDLL.GetFullServerFilePathForUNCPath(TheBrowseFolderForSCOFilesFolderBrowserDialogForm.SelectedPath)
 
                     'Now if the User's UNC Path can be converted into a Full Server File Path & if so, is the Full Server File Path Valid & if all that is ok, then proceed!
                     If (FullServerFilePathConvertedFromUsersUserNameComputerNameDomainControllerNameUNCConverter <> Nothing) Then
                         If (FullServerFilePathConvertedFromUsersUserNameComputerNameDomainControllerNameUNCConverter <> "") Then
                             ' The converted path is written back into the dialog's SelectedPath
                             ' and checked again from there before it is used.
-                            If (GlobalLibraryDLL.IsFilePathValid(CType(FullServerFilePathConvertedFromUsersUserNameComputerNameDomainControllerNameUNCConverter, String))) Then
+                            If (GlobalLibraryDLL.IsFilePathValid(FullServerFilePathConvertedFromUsersUserNameComputerNameDomainControllerNameUNCConverter)) Then
                                 'Now with the Full Server File Path Valid, make sure it actually exists & can be converted into a valid Full Server File Path
-                                If (GlobalLibraryDLL.DoesDirectoryExistAtFullServerFilePath(CType(FullServerFilePathConvertedFromUsersUserNameComputerNameDomainControllerNameUNCConverter, String))) Then
+                                If (GlobalLibraryDLL.DoesDirectoryExistAtFullServerFilePath(FullServerFilePathConvertedFromUsersUserNameComputerNameDomainControllerNameUNCConverter)) Then
                                     'Make sure the Full Server File Path doesn't end in a "\" Character, if it does then trim the last "\" from the string
                                     If (FullServerFilePathConvertedFromUsersUserNameComputerNameDomainControllerNameUNCConverter.Substring(FullServerFilePathConvertedFromUsersUserNameComputerNameDomainControllerNameUNCConverter.Length - 1, 1) = "\") Then FullServerFilePathConvertedFromUsersUserNameComputerNameDomainControllerNameUNCConverter = FullServerFilePathConvertedFromUsersUserNameComputerNameDomainControllerNameUNCConverter.Substring(0, FullServerFilePathConvertedFromUsersUserNameComputerNameDomainControllerNameUNCConverter.Length - 1)
 
                                     'Now update the Browse Dialog Selected Path Value to the Full Server File Path Value!!!
-                                    TheBrowseFolderForSCOFilesFolderBrowserDialogForm.SelectedPath = CType(FullServerFilePathConvertedFromUsersUserNameComputerNameDomainControllerNameUNCConverter, String)
+                                    TheBrowseFolderForSCOFilesFolderBrowserDialogForm.SelectedPath = FullServerFilePathConvertedFromUsersUserNameComputerNameDomainControllerNameUNCConverter
 
                                     'Now that the Full Server File Path is valid & it exists, populate the Full Server File Path Seek TextBox with the Full Server File Path
-                                    If (GlobalLibraryDLL.IsFilePathValid(TheBrowseFolderForSCOFilesFolderBrowserDialogForm.SelectedPath.ToString())) Then
+                                    If (GlobalLibraryDLL.IsFilePathValid(TheBrowseFolderForSCOFilesFolderBrowserDialogForm.SelectedPath)) Then
                                         'Now with the Full Server File Path defined & valid make sure it actually exists on the Server!
-                                        If (GlobalLibraryDLL.DoesDirectoryExistAtFullServerFilePath(TheBrowseFolderForSCOFilesFolderBrowserDialogForm.SelectedPath.ToString()) = True) Then
+                                        If (GlobalLibraryDLL.DoesDirectoryExistAtFullServerFilePath(TheBrowseFolderForSCOFilesFolderBrowserDialogForm.SelectedPath) = True) Then
                                             'Now populate the Fat Manifest Full Server File Path TextBox with the Full Server File Path from the Folder to Seek Browse Dialog since its valid & exists!!!
-                                            IMSManifestFatManifestSCOFolderFilePathTextBox.Text = CType(TheBrowseFolderForSCOFilesFolderBrowserDialogForm.SelectedPath.ToString(), String)
+                                            IMSManifestFatManifestSCOFolderFilePathTextBox.Text = TheBrowseFolderForSCOFilesFolderBrowserDialogForm.SelectedPath
                                         Else
                                             ' Every failure in the UNC branch shows this same
                                             ' message. That covers a conversion giving nothing, an
@@ -382,14 +382,14 @@ Partial Public Class IMSManifestGenerator
     Private Sub IMSManifestCustomIDCheckBox_CheckedChanged(ByVal Sender As System.Object, ByVal e As System.EventArgs) Handles IMSManifestCustomIDCheckBox.CheckedChanged
         'Clear the Custom ID Text Box & then enable or disable the Custom ID Text Box & the Custom ID Feedback Label
         IMSManifestCustomIDTextBox.Text = ""
-        IMSManifestCustomIDTextBox.Enabled = CType(IMSManifestCustomIDCheckBox.Checked, Boolean)
-        IMSManifestCustomIDTextBox.Visible = CType(IMSManifestCustomIDCheckBox.Checked, Boolean)
+        IMSManifestCustomIDTextBox.Enabled = IMSManifestCustomIDCheckBox.Checked
+        IMSManifestCustomIDTextBox.Visible = IMSManifestCustomIDCheckBox.Checked
         IMSManifestCustomIDFeedbackLabel.ForeColor = System.Drawing.Color.FromArgb(255, 0, 0)
         ' Same reset as for the folder feedback label: red with this character, whichever way the
         ' box was toggled.
-        IMSManifestCustomIDFeedbackLabel.Text = CType(Chr(251), String)
-        IMSManifestCustomIDFeedbackLabel.Enabled = CType(IMSManifestCustomIDCheckBox.Checked, Boolean)
-        IMSManifestCustomIDFeedbackLabel.Visible = CType(IMSManifestCustomIDCheckBox.Checked, Boolean)
+        IMSManifestCustomIDFeedbackLabel.Text = Chr(251)
+        IMSManifestCustomIDFeedbackLabel.Enabled = IMSManifestCustomIDCheckBox.Checked
+        IMSManifestCustomIDFeedbackLabel.Visible = IMSManifestCustomIDCheckBox.Checked
 
         'Now Disable the IMS Manifest Tabs, IMS Manifest String & SeminarAuthor Full Server File Path Text Box!
         IMSManifestGeneratorTabControlObject.Enabled = False : IMSManifestGeneratorTabControlObject.Visible = False
