@@ -4,30 +4,6 @@ Imports System.Xml
 Partial Public Class IMSManifestGenerator
     Inherits System.Windows.Forms.Form
 
-#Region "Declarations"
-    ' Labels
-
-    ' Menus
-
-    ' Textboxes
-
-    ' ComboBoxes
-
-    ' Checkboxes
-
-    ' Textboxes
-
-    ' Buttons
-
-    ' Checkboxes
-
-    ' Textboxes
-
-    ' Buttons
-
-    ' Textboxes
-#End Region
-
 #Region "Private Events, Properties & Methods"
 #Region "Private Properties & Methods"
     ''' <summary>
@@ -390,7 +366,7 @@ Partial Public Class IMSManifestGenerator
 
                         Dim FilenameString As String = "Invalid Filename!"
                         FilenameString = FilenameString & ControlChars.NewLine
-                        FilenameString = FilenameString & ControlChars.NewLine & "The filename must be called " & Chr(34) & "imsmanifest.xml" & Chr(34) & "!"
+                        FilenameString = FilenameString & ControlChars.NewLine & "The filename must be called " & ControlChars.Quote & "imsmanifest.xml" & ControlChars.Quote & "!"
 
                         MessageBox.Show(FilenameString, "Invalid Filename!", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                     Else
@@ -607,7 +583,7 @@ Partial Public Class IMSManifestGenerator
                                         FilenameString = FilenameString & ControlChars.NewLine
                                         ' The message names the exact required file, including the
                                         ' case of ModuleID.
-                                        FilenameString = FilenameString & ControlChars.NewLine & "The file (based on your selections) must be called " & Chr(34) & GetKey_A_FromSection_B_FromINIFileString_C("ModuleID", "Module", SeminarAuthorMFOCompleteFileStringTextBox.Text) & ".mfo" & Chr(34) & "!"
+                                        FilenameString = FilenameString & ControlChars.NewLine & "The file (based on your selections) must be called " & ControlChars.Quote & GetKey_A_FromSection_B_FromINIFileString_C("ModuleID", "Module", SeminarAuthorMFOCompleteFileStringTextBox.Text) & ".mfo" & ControlChars.Quote & "!"
 
                                         MessageBox.Show(FilenameString, "Invalid Filename!", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                                     End If

@@ -424,7 +424,6 @@ Partial Public Class IMSManifestGenerator
         ' DropDownList blocks typed text. The selected item is therefore always one of the numeric
         ' strings added below and never free text.
         IMSManifestModuleWidthComboBox.DropDownStyle = ComboBoxStyle.DropDownList
-        y = 0
         y = 100
         ' Adds 1901 entries, "100" through "2000" inclusive. Width can only be picked from this
         ' range because the style is DropDownList.
@@ -450,7 +449,6 @@ Partial Public Class IMSManifestGenerator
         IMSManifestModuleHeightComboBox.Width = 70
         IMSManifestModuleHeightComboBox.Location = New Point(270, 280)
         IMSManifestModuleHeightComboBox.DropDownStyle = ComboBoxStyle.DropDownList
-        x = 0
         x = 100
         ' Adds 1401 entries, "100" through "1500" inclusive.
         Do While (x <= 1500)
@@ -494,7 +492,6 @@ Partial Public Class IMSManifestGenerator
         IMSManifestPassmarkComboBox.Width = 50
         IMSManifestPassmarkComboBox.Location = New Point(370, 320)
         IMSManifestPassmarkComboBox.DropDownStyle = ComboBoxStyle.DropDownList
-        y = 0
         y = 0
         ' Adds 101 entries, "0" through "100" inclusive, so the pass mark is always a whole-number
         ' percentage.

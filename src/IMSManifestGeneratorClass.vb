@@ -7,14 +7,6 @@ Imports System.ComponentModel
 Partial Public Class IMSManifestGenerator
     Inherits System.Windows.Forms.Form
 
-    'This is the SENDER of the event
-    'This is the SENDER of the event
-    'This is the SENDER of the event
-    'This is the SENDER of the event
-    'This is the SENDER of the event
-    'This is the SENDER of the event
-    'This is the SENDER of the event
-
 #Region "Subroutines"
     'Whenever the Manifest Description has been modified we should set the project files invalid after the change
     Private Sub IMSManifestDescriptionRichTextBox_TextChange(ByVal Sender As Object, ByVal e As System.EventArgs) Handles IMSManifestDescriptionRichTextBox.TextChanged

@@ -94,7 +94,7 @@ Partial Public Class IMSManifestGenerator
                                                                                 ' exactly the folder plus a backslash. That counts
                                                                                 ' as a bad path and fails the whole conversion.
                                                                                 If (TheFullServerFilePathArrayList.Item(TheLoopPosition) <> "") Then
-                                                                                    TheFatManifestXMLStringToAppend = TheFatManifestXMLStringToAppend & vbNewLine & vbTab & vbTab & vbTab & "<file href=" & Chr(34) & HttpUtility.HtmlEncode(CType(TheFullServerFilePathArrayList.Item(TheLoopPosition), String)) & Chr(34) & "/>"
+                                                                                    TheFatManifestXMLStringToAppend = TheFatManifestXMLStringToAppend & vbNewLine & vbTab & vbTab & vbTab & "<file href=" & ControlChars.Quote & HttpUtility.HtmlEncode(CType(TheFullServerFilePathArrayList.Item(TheLoopPosition), String)) & ControlChars.Quote & "/>"
                                                                                 Else
                                                                                     TheFullServerFilePathArrayListHasABadPath = True
                                                                                 End If
@@ -119,7 +119,7 @@ Partial Public Class IMSManifestGenerator
                                                         'Now before adding the SCO Files to the IMS Manifest Content make sure they actually exist!!!
                                                         If (IMSManifestCompleteFileStringTextBox.Text.IndexOf(vbNewLine) <> -1) Then
                                                             'Next, make sure the IMS Manifest String has more than 6 lines of code, if it doesn't then the Manifest file is invalid, therefore exit the method & don't change the Manifest String!
-                                                            Dim TheXMLFileGeneratedAsAStringSplitIntoArrayElements As String() = IMSManifestCompleteFileStringTextBox.Text.Split(Chr(13))
+                                                            Dim TheXMLFileGeneratedAsAStringSplitIntoArrayElements As String() = IMSManifestCompleteFileStringTextBox.Text.Split(ControlChars.Cr)
                                                             ' The text is split on CR only, so every element
                                                             ' after the first still starts with the LF that
                                                             ' followed it. The Trim in the test below removes
@@ -270,7 +270,7 @@ Partial Public Class IMSManifestGenerator
     Private Sub ConfirmOnExit(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         'If both the Save Manifest & MFO Event Handlers are Enabled, ask to user whether or not he'd like to save both files to the selected Full Server File Path
         If (FileSaveIMSManifestMenuItem.Enabled = True Or FileSaveSeminarAuthorMFOMenuItem.Enabled = True) Then
-            If (MessageBox.Show("You have generated an IMS Manifest & MFO." & Chr(13) & Chr(10) & Chr(13) & Chr(10) & "Do you wish to save these files?", "Save IMS Manifest/MFO?", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes) Then
+            If (MessageBox.Show("You have generated an IMS Manifest & MFO." & vbCrLf & vbCrLf & "Do you wish to save these files?", "Save IMS Manifest/MFO?", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes) Then
                 'Now save the IMS Manifest Files, unless they already exist!
                 If (FileSaveIMSManifestMenuItem.Enabled = True) Then
                     ' A failed manifest save keeps the form open, but the MFO save below is still
@@ -314,10 +314,10 @@ Partial Public Class IMSManifestGenerator
                         'Now populate the Fat Manifest Full Server File Path TextBox with the Full Server File Path from the Folder to Seek Browse Dialog since its valid & exists!!!
                         IMSManifestFatManifestSCOFolderFilePathTextBox.Text = TheBrowseFolderForSCOFilesFolderBrowserDialogForm.SelectedPath
                     Else
-                        MessageBox.Show("Unable to find the SCO Folder." & Chr(13) & Chr(10) & Chr(13) & Chr(10) & "Please check the file path & try again.", "Error Reading SCO Folder!", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                        MessageBox.Show("Unable to find the SCO Folder." & vbCrLf & vbCrLf & "Please check the file path & try again.", "Error Reading SCO Folder!", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                     End If
                 Else
-                    MessageBox.Show("Invalid File Path for SCO Folder!" & Chr(13) & Chr(10) & Chr(13) & Chr(10) & "Please select an alternate location & try again.", "Invalid File Path!", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                    MessageBox.Show("Invalid File Path for SCO Folder!" & vbCrLf & vbCrLf & "Please select an alternate location & try again.", "Invalid File Path!", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 End If
             Else
                 'Now make sure the File Path Seek TextBox contains a Valid UNC Path!!!
@@ -349,27 +349,27 @@ Partial Public Class IMSManifestGenerator
                                             ' Every failure in the UNC branch shows this same
                                             ' message. That covers a conversion giving nothing, an
                                             ' invalid path, or a path that doesn't exist.
-                                            MessageBox.Show("UNC Network Paths are not supported!" & Chr(13) & Chr(10) & Chr(13) & Chr(10) & "Please select an alternate location & try again.", "UNC Network Path!", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                                            MessageBox.Show("UNC Network Paths are not supported!" & vbCrLf & vbCrLf & "Please select an alternate location & try again.", "UNC Network Path!", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                                         End If
                                     Else
-                                        MessageBox.Show("UNC Network Paths are not supported!" & Chr(13) & Chr(10) & Chr(13) & Chr(10) & "Please select an alternate location & try again.", "UNC Network Path!", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                                        MessageBox.Show("UNC Network Paths are not supported!" & vbCrLf & vbCrLf & "Please select an alternate location & try again.", "UNC Network Path!", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                                     End If
                                 Else
-                                    MessageBox.Show("UNC Network Paths are not supported!" & Chr(13) & Chr(10) & Chr(13) & Chr(10) & "Please select an alternate location & try again.", "UNC Network Path!", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                                    MessageBox.Show("UNC Network Paths are not supported!" & vbCrLf & vbCrLf & "Please select an alternate location & try again.", "UNC Network Path!", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                                 End If
                             Else
-                                MessageBox.Show("UNC Network Paths are not supported!" & Chr(13) & Chr(10) & Chr(13) & Chr(10) & "Please select an alternate location & try again.", "UNC Network Path!", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                                MessageBox.Show("UNC Network Paths are not supported!" & vbCrLf & vbCrLf & "Please select an alternate location & try again.", "UNC Network Path!", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                             End If
                         Else
-                            MessageBox.Show("UNC Network Paths are not supported!" & Chr(13) & Chr(10) & Chr(13) & Chr(10) & "Please select an alternate location & try again.", "UNC Network Path!", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                            MessageBox.Show("UNC Network Paths are not supported!" & vbCrLf & vbCrLf & "Please select an alternate location & try again.", "UNC Network Path!", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                         End If
                     Else
-                        MessageBox.Show("UNC Network Paths are not supported!" & Chr(13) & Chr(10) & Chr(13) & Chr(10) & "Please select an alternate location & try again.", "UNC Network Path!", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                        MessageBox.Show("UNC Network Paths are not supported!" & vbCrLf & vbCrLf & "Please select an alternate location & try again.", "UNC Network Path!", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                     End If
                 Else
                     ' Reached when the selection is neither a valid file path nor a valid UNC
                     ' path.
-                    MessageBox.Show("Invalid File Path for SCO Folder!" & Chr(13) & Chr(10) & Chr(13) & Chr(10) & "Please select an alternate location & try again.", "Invalid File Path!", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                    MessageBox.Show("Invalid File Path for SCO Folder!" & vbCrLf & vbCrLf & "Please select an alternate location & try again.", "Invalid File Path!", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 End If
             End If
         End If
