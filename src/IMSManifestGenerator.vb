@@ -4,6 +4,4 @@ Option Explicit On
 Partial Public Class IMSManifestGenerator
     Inherits System.Windows.Forms.Form
 
-    'Control variables.
-
 End Class

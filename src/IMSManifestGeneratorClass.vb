@@ -411,6 +411,4 @@ Partial Public Class IMSManifestGenerator
     End Sub
 
 #End Region
-#Region "Functions"
-#End Region
 End Class

@@ -8,10 +8,6 @@ Imports System.Web
 Partial Public Class IMSManifestGenerator
     Inherits System.Windows.Forms.Form
 
-#Region "IMS MANIFEST INFORMATION CONTROL VARIABLES"
-
-#End Region
-
 #Region "FULL SERVER FILE PATH METHODS"
     ''' <summary>
     ''' This procedure converts the IMS Manifest Skin Type File into a Fat Manifest File
